@@ -790,7 +790,7 @@ Public Class cCoin
             End If
 
             If bEverythingOK Then
-                sqlText = "select C.CoinID,C.CoinYear,C.CoinMint,C.ConditionID,C.Location,C.CategoryID," & _
+                sqlText = "select C.CoinID,C.CoinYear,C.CoinMint,C.ConditionID,C.LocationID,C.CategoryID," & _
                     "Isnull(C.Description,'') as [Description]," & _
                     "Isnull(C.CoinOther,'') as [CoinOther]," & _
                     "C.Quantity,C.QtyType,C.ConditionBasisID," & _

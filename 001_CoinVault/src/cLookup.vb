@@ -426,13 +426,13 @@ Public Class cLookup
                 ElseIf Not IsNumeric(iGroupID) Then
                     blnValid = False
                     errorList.Add("Group ID must be a numeric value")
-                ElseIf iFormAction = xeFormAction.dataDelete And IsDBNull(iLookupID) Then
+                ElseIf iFormAction = FormAction.Delete And IsDBNull(iLookupID) Then
                     blnValid = False
                     errorList.Add("Lookup ID not specified")
-                ElseIf iFormAction = xeFormAction.dataDelete And Len(iLookupID) = 0 Then
+                ElseIf iFormAction = FormAction.Delete And Len(iLookupID) = 0 Then
                     blnValid = False
                     errorList.Add("Lookup ID not specified")
-                ElseIf iFormAction = xeFormAction.dataDelete And Not IsNumeric(iLookupID) Then
+                ElseIf iFormAction = FormAction.Delete And Not IsNumeric(iLookupID) Then
                     blnValid = False
                     errorList.Add("Lookup ID must be a numeric value")
                 End If
@@ -443,7 +443,7 @@ Public Class cLookup
                 ' the parameters. Set LookupName, LookupCode and Notes before calling.
                 If ValidateLookupData(iFormAction, objDict, errorList) Then
 
-                    If iFormAction = xeFormAction.dataInsert Then
+                    If iFormAction = FormAction.Add Then
 
                         strSQL = "select count(LookupID) from Lookup where LookupCode = ':1'"
                         strSQL = Replace(strSQL, ":1", Replace(objDict("LookupCode"), "'", "''"))
@@ -475,7 +475,7 @@ Public Class cLookup
                     objData = New cSQLAccess
                     objCn = objData.ConnectAndOpen()
                     objCmd = New SqlClient.SqlCommand(strSQL, objCn)
-                    If iFormAction = xeFormAction.dataInsert Then
+                    If iFormAction = FormAction.Add Then
                         ' These two parameters exist only in the insert statement. The update
                         ' statement uses @LookupID instead.
                         objParam = New SqlClient.SqlParameter("@LookupValue", SqlDbType.VarChar, 10)
@@ -505,7 +505,7 @@ Public Class cLookup
 
                     objCmd.CommandText = strSQL
                     objCmd.Connection = objCn
-                    If iFormAction = xeFormAction.dataInsert Then
+                    If iFormAction = FormAction.Add Then
                         ' Insert the record and obtain the Inserted ID value.
                         lLookupID = objCmd.ExecuteScalar
                         ' The new ID is passed back to the caller through the ByRef parameter.
@@ -616,13 +616,13 @@ Public Class cLookup
         ' Each field is checked on its own rather than in an ElseIf chain, so every invalid
         ' field is reported in one pass. Valid values go into objDict under the keys
         ' LookupUpdate reads.
-        If Not objUtils.CheckString(m_strLookupName, objValue, "", 1, 50) Then
+        If Not objUtils.CheckString(m_strLookupName, objValue, "", 1, 50, False) Then
             errorList.Add("Lookup Name must be between 1 and 50 characters")
             blnOK = False
         Else
             objDict("LookupName") = objValue
         End If
-        If Not objUtils.CheckString(m_strLookupCode, objValue, "", 1, 50) Then
+        If Not objUtils.CheckString(m_strLookupCode, objValue, "", 1, 50, False) Then
             errorList.Add("Lookup Code must be between 1 and 50 characters")
             blnOK = False
         Else

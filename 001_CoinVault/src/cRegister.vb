@@ -133,7 +133,7 @@ Public Class cRegister
     Function WriteIsolatedStorage(ByVal strName As String, _
                                      ByVal strRegNum As String, _
                                      ByVal strDate As Date)
-        Dim isoStore As IsolatedStorage.IsolatedStorageFile
+        Dim isoStore As IsolatedStorageFile
         isoStore = IsolatedStorageFile.GetStore(IsolatedStorageScope.User Or IsolatedStorageScope.Assembly, Nothing, Nothing)
 
 
@@ -151,7 +151,7 @@ Public Class cRegister
     Private Function ReadIsolatedStorage(ByRef strName As String, _
                                                ByRef strRegNum As String, _
                                                ByRef strDate As Date)
-        Dim isoStore As IsolatedStorage.IsolatedStorageFile
+        Dim isoStore As IsolatedStorageFile
         isoStore = IsolatedStorageFile.GetStore(IsolatedStorageScope.User Or IsolatedStorageScope.Assembly, Nothing, Nothing)
 
 
@@ -167,7 +167,7 @@ Public Class cRegister
 
     Function DeleteIsolatedStorage()
         Try
-            Dim isoStore As IsolatedStorage.IsolatedStorageFile
+            Dim isoStore As IsolatedStorageFile
             isoStore = IsolatedStorageFile.GetStore(IsolatedStorageScope.User Or IsolatedStorageScope.Assembly, Nothing, Nothing)
             isoStore.DeleteFile(m_strIsolatedStorageFileName)
             isoStore = Nothing

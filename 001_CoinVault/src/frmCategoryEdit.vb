@@ -15,10 +15,10 @@ Public Class frmCategoryEdit
     ' our category ID
     Private m_iCategoryID As Integer = -1
     ' are we in edit or add mode
-    Private m_iFormAction As Integer = eFormMode.Add
+    Private m_iFormAction As Integer = FormAction.Add
 
     ''' <summary>
-    ''' Load reads this, so it must be set to an eFormMode value before the form is shown.
+    ''' Load reads this, so it must be set to an FormAction value before the form is shown.
     ''' </summary>
     Public Property FormMode() As Integer
         Get
@@ -55,7 +55,7 @@ Public Class frmCategoryEdit
 
         objCategory = New cCategory
 
-        If (m_iFormAction = eFormMode.Edit) Then
+        If (m_iFormAction = FormAction.Edit) Then
             Dim objErrParams As Object
             Dim strError As String = ""
             Dim objErr As ArrayList
@@ -82,7 +82,7 @@ Public Class frmCategoryEdit
 
         ' lngParentID is 0 unless an Edit load succeeded. The list is built for category type 1,
         ' the same type Submit saves.
-        cbParent.DataSource() = objCategory.OptionGetCategories(modCommon.g_iGroupID, 1, eOptionAction.Add, intSelectedIndex, lngParentID, True, False)
+        cbParent.DataSource() = objCategory.OptionGetCategories(modCommon.g_iGroupID, 1, FormAction.Add, intSelectedIndex, lngParentID, True, False)
         cbParent.DisplayMember() = "ItemName"
         cbParent.ValueMember() = "ItemID"
         ' Assigning the data source and index raises the change handlers that enable Submit, as
@@ -118,7 +118,7 @@ Public Class frmCategoryEdit
             ' error
             MsgBox(modCommon.ConvertErrorArrayToString(objErrors), modCommon.m_objMsgBoxStyleEntryError, "Coin Vault")
         Else
-            If (m_iFormAction = eFormMode.Edit) Then
+            If (m_iFormAction = FormAction.Edit) Then
                 strReturn = "Entry updated"
             Else
                 strReturn = "Entry added"
@@ -126,7 +126,7 @@ Public Class frmCategoryEdit
 
             MsgBox(strReturn, modCommon.m_objMsgBoxStyleSuccess, "Coin Vault")
 
-            If (m_iFormAction = eFormMode.Add) Then
+            If (m_iFormAction = FormAction.Add) Then
                 ' reset the form
                 txtName.Text = ""
                 txtDesc.Text = ""

@@ -536,6 +536,13 @@ Module modCommon
         Return Result
     End Function
 
+    ''' <summary>
+    ''' Hands the address to the user's browser.
+    ''' </summary>
+    Public Sub LaunchIE(ByVal strAddress As String)
+        System.Diagnostics.Process.Start(strAddress)
+    End Sub
+
     Public Function GetPathForAttachments() As String
         Dim strPathForAttach As String = Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location)
         Dim iPos As Integer = InStr(strPathForAttach, "bin")

@@ -440,7 +440,7 @@ Module modCommon
 
             iMonth = Month(CType(strTodayDate, Date))
             iYear = Year(CType(strTodayDate, Date))
-            iDay = Day(CType(strTodayDate, Date))
+            iDay = DateAndTime.Day(CType(strTodayDate, Date))
 
             strFromDateFormatted = iMonth & "/" & iDay & "/" & iYear
             datFromOut = strFromDateFormatted & " 12:00 AM"
@@ -475,13 +475,13 @@ Module modCommon
 
             iMonth = Month(CType(strDateFrom, Date))
             iYear = Year(CType(strDateFrom, Date))
-            iDay = Day(CType(strDateFrom, Date))
+            iDay = DateAndTime.Day(CType(strDateFrom, Date))
 
             strFromDateFormatted = iMonth & "/" & iDay & "/" & iYear
             datFromOut = strFromDateFormatted & " 12:00 AM"
             iMonth = Month(CType(strDateTo, Date))
             iYear = Year(CType(strDateTo, Date))
-            iDay = Day(CType(strDateTo, Date))
+            iDay = DateAndTime.Day(CType(strDateTo, Date))
 
             strToDateFormatted = iMonth & "/" & iDay & "/" & iYear
             datToOut = strToDateFormatted & " 11:59 PM"
