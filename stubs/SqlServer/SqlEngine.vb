@@ -151,6 +151,11 @@ Public Class SqlEngine
     Public Function Query(ByVal conn As SqliteConnection, ByVal strStatement As String, ByVal values As Dictionary(Of String, Object)) As SqlResult
         Dim strSql As String = Translate(strStatement)
         If Regex.IsMatch(strSql, "\bsysdatabases\b", RegexOptions.IgnoreCase) Then FillSysDatabases(conn)
+        ' INSERT without a column list fills every column but the identity one, as in SQL Server.
+        Dim mInsert As Match = Regex.Match(strSql, "^\s*insert\s+into\s+(\[?\w+\]?)\s+values\b", RegexOptions.IgnoreCase)
+        If mInsert.Success Then
+            strSql = strSql.Substring(0, mInsert.Length - 6) & "(" & String.Join(",", NonIdentityColumns(conn, mInsert.Groups(1).Value)) & ") " & strSql.Substring(mInsert.Length - 6)
+        End If
         Dim result As New SqlResult
         Try
             Using cmd As SqliteCommand = conn.CreateCommand()
@@ -195,6 +200,19 @@ Public Class SqlEngine
         Catch ex As FormatException
             Return reader.GetString(i)
         End Try
+    End Function
+
+    Private Shared Function NonIdentityColumns(ByVal conn As SqliteConnection, ByVal strTable As String) As List(Of String)
+        Dim columns As New List(Of String)
+        Using cmd As SqliteCommand = conn.CreateCommand()
+            cmd.CommandText = "PRAGMA table_info(" & strTable & ")"
+            Using reader As SqliteDataReader = cmd.ExecuteReader()
+                While reader.Read()
+                    If Not (CLng(reader("pk")) = 1 AndAlso CStr(reader("type")).ToUpperInvariant() = "INTEGER") Then columns.Add("[" & CStr(reader("name")) & "]")
+                End While
+            End Using
+        End Using
+        Return columns
     End Function
 
     Private Sub FillSysDatabases(ByVal conn As SqliteConnection)
@@ -494,7 +512,7 @@ Public Class SqlEngine
     End Function
 
     ''' <summary>
-    ''' 'm/d/yyyy', optionally with h:mm and AM/PM, becomes 'yyyy-MM-dd HH:mm:ss' so that it
+    ''' 'm/d/yyyy', optionally with h:mm and AM/PM, becomes 'yyyy-MM-dd HH:mm:ss.fff', as dates are stored, so that it
     ''' compares with the stored dates.
     ''' </summary>
     Private Shared Function DateLiteral(ByVal tok As String) As String
@@ -502,7 +520,7 @@ Public Class SqlEngine
         If Not Regex.IsMatch(s, "^\d{1,2}/\d{1,2}/\d{4}(\s+\d{1,2}:\d{2}(:\d{2})?(\s*[AP]M)?)?$", RegexOptions.IgnoreCase) Then Return tok
         Dim d As Date
         If Not Date.TryParse(s, Globalization.CultureInfo.GetCultureInfo("en-US"), Globalization.DateTimeStyles.None, d) Then Return tok
-        Return "'" & d.ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'"
+        Return "'" & d.ToString("yyyy-MM-dd HH:mm:ss.fff", Globalization.CultureInfo.InvariantCulture) & "'"
     End Function
 #End Region
 

@@ -1,4 +1,5 @@
-Imports CoinVaultRegister
+Imports frmRegister = CoinVaultRegister.frmRegister
+Imports cRegister = CoinVaultRegister.cRegister
 
 ''' <summary>
 ''' CoinVaultRegister's window and the trial record behind it. No number that passes the
