@@ -48,6 +48,11 @@ Public Class frmCoinList
         g_frmCoinList = Me
 
         SetupGrid()
+        ' Bound to an empty table until sign-in, since Mono's DataGrid needs a data source when
+        ' it loses the focus.
+        m_objDS = New DataSet
+        m_objDS.Tables.Add(m_strMappingName)
+        gridList.SetDataBinding(m_objDS, m_strMappingName)
         If m_bUserValidated Then
             EnableButtons()
             EnableContextMenu()

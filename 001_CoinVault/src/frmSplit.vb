@@ -37,7 +37,9 @@ Public Class frmSplit
         objCoinList.MdiParent = Me
         objCoinList.Show()
         objCoinList.WindowState = FormWindowState.Maximized
+    End Sub
 
+    Private Sub frmSplit_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         If m_bDoLogin Then
             MenuSignIn_Click(Me, EventArgs.Empty)
         End If

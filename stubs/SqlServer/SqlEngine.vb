@@ -69,7 +69,7 @@ Public Class SqlEngine
     End Sub
 
     Public Function Open(ByVal strDatabase As String) As SqliteConnection
-        Dim conn As New SqliteConnection("Data Source=" & DatabaseFile(strDatabase))
+        Dim conn As New SqliteConnection("Data Source=" & DatabaseFile(strDatabase) & ";Synchronous=Off")
         conn.Open()
         Return conn
     End Function

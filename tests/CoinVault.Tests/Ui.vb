@@ -1,0 +1,27 @@
+''' <summary>
+''' What the form tests do as a user would: find a control by name and let the message loop run
+''' until something has happened.
+''' </summary>
+Public Module Ui
+
+    Public Function Find(Of T As Control)(ByVal frm As Control, ByVal strName As String) As T
+        Return CType(frm.Controls.Find(strName, True)(0), T)
+    End Function
+
+    Public Sub Click(ByVal frm As Control, ByVal strName As String)
+        Find(Of Button)(frm, strName).PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' Runs the message loop until the condition holds; fails after ten seconds.
+    ''' </summary>
+    Public Sub WaitFor(ByVal condition As Func(Of Boolean))
+        Dim dtEnd As Date = Now.AddSeconds(10)
+        While Not condition()
+            If Now > dtEnd Then Throw New TimeoutException("The form did not get there in time.")
+            Application.DoEvents()
+            System.Threading.Thread.Sleep(20)
+        End While
+    End Sub
+
+End Module
