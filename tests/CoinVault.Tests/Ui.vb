@@ -24,4 +24,33 @@ Public Module Ui
         End While
     End Sub
 
+    ''' <summary>
+    ''' The main window after a successful sign-in (the steps MenuSignIn_Click takes once the
+    ''' dialog returns OK), on an installed database.
+    ''' </summary>
+    Public Function OpenMainWindowSignedIn() As CoinVault.frmSplit
+        InstalledDatabase.EnsureInstalled()
+        Dim frm As New CoinVault.frmSplit
+        CoinVault.m_bDoLogin = False
+        frm.Show()
+        CoinVault.m_bDoLogin = True
+        CoinVault.m_bUserValidated = True
+        frm.RefreshMenu()
+        frm.UserValidatedProcessing()
+        Return frm
+    End Function
+
+    Public Sub CloseMainWindow(ByVal frm As CoinVault.frmSplit)
+        CoinVault.m_bUserValidated = False
+        frm.Close()
+    End Sub
+
+    ''' <summary>
+    ''' The rows the coin list shows, as YearMint values.
+    ''' </summary>
+    Public Function ListedCoins() As String()
+        Dim objDS As DataSet = CType(CoinVault.g_frmCoinList.gridList.DataSource, DataSet)
+        Return objDS.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("YearMint"))).ToArray()
+    End Function
+
 End Module

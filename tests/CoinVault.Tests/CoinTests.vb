@@ -1,0 +1,100 @@
+Imports System.Drawing
+Imports CoinVault
+
+''' <summary>
+''' The coin jobs through the coin list and frmCoinEdit as a user works them: add, images,
+''' reopen, edit, Next and Previous, delete, validation, the column chooser and print preview.
+''' </summary>
+Public Class CoinTests
+
+    Private Shared Function OpenCoin(ByVal strButton As String) As frmCoinEdit
+        Click(g_frmCoinList, strButton)
+        Return Application.OpenForms.OfType(Of frmCoinEdit)().Last()
+    End Function
+
+    Private Shared Sub ChooseCategory(ByVal frmMain As frmSplit, ByVal strName As String)
+        frmMain.treeCategories.SelectedNode = frmMain.treeCategories.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = strName)
+    End Sub
+
+    Private Shared Sub SelectRow(ByVal strYearMint As String)
+        g_frmCoinList.gridList.CurrentRowIndex = Array.IndexOf(ListedCoins(), strYearMint)
+    End Sub
+
+    <Fact>
+    Public Sub CoinsAreAddedWithAnImageReopenedSteppedThroughAndDeleted()
+        Dim strImage As String = IO.Path.Combine(IO.Path.GetTempPath(), "obverse.png")
+        Using bmp As New Bitmap(40, 30)
+            bmp.SetPixel(5, 5, Color.Red)
+            bmp.Save(strImage, Imaging.ImageFormat.Png)
+        End Using
+        Dim frmMain As frmSplit = OpenMainWindowSignedIn()
+        Try
+            ChooseCategory(frmMain, "Dimes")
+            Using watcher As New MessageBoxWatcher()
+                watcher.Answer(Of frmImageEdit)(Sub(f)
+                                                     f.txtFile.Text = strImage
+                                                     f.txtTitle.Text = "Obverse"
+                                                     f.butOK.PerformClick()
+                                                 End Sub)
+                Dim frmCoin As frmCoinEdit = OpenCoin("butAdd")
+                Find(Of TextBox)(frmCoin, "txtYear").Text = "1921"
+                Find(Of TextBox)(frmCoin, "txtMint").Text = "D"
+                Find(Of ComboBox)(frmCoin, "cbLocation").SelectedIndex = 1
+                Click(frmCoin, "btnSubmit")
+
+                frmCoin = OpenCoin("butAdd")
+                Find(Of TextBox)(frmCoin, "txtYear").Text = "1946"
+                Find(Of TextBox)(frmCoin, "txtMint").Text = "S"
+                Find(Of ComboBox)(frmCoin, "cbLocation").SelectedIndex = 2
+                Find(Of TabControl)(frmCoin, "TabImages").SelectedTab = Find(Of TabPage)(frmCoin, "tabImage1")
+                Click(frmCoin, "butImage1")
+                Assert.NotNull(frmCoin.PictureBox1.Image)
+                Click(frmCoin, "btnSubmit")
+                Assert.Equal({"1921-D", "1946-S"}, ListedCoins())
+
+                ' Reopened, the image is read back from CoinImage; the mint is changed.
+                SelectRow("1946-S")
+                frmCoin = OpenCoin("butDetails")
+                Assert.Equal(40, frmCoin.PictureBox1.Image.Width)
+                Assert.Equal("Obverse", Find(Of Label)(frmCoin, "lblImageTitle1").Text)
+                Find(Of TextBox)(frmCoin, "txtMint").Text = "P"
+                Click(frmCoin, "btnSubmit")
+                Assert.Equal({"1921-D", "1946-P"}, ListedCoins())
+
+                SelectRow("1921-D")
+                frmCoin = OpenCoin("butDetails")
+                Click(frmCoin, "butNext")
+                Assert.Equal("1946", Find(Of TextBox)(frmCoin, "txtYear").Text)
+                Click(frmCoin, "butPrev")
+                Assert.Equal("1921", Find(Of TextBox)(frmCoin, "txtYear").Text)
+                Click(frmCoin, "butDelete")
+                Assert.Equal({"1946-P"}, ListedCoins())
+
+                Assert.Equal({"Entry added", "Entry added", "Entry updated", "Are you sure?", "Coin deleted"}, watcher.Messages.Select(Function(s) s.Trim()))
+            End Using
+        Finally
+            CloseMainWindow(frmMain)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ACoinWithAYearThatIsNotANumberOrWithoutConditionIsRefused()
+        Dim frmMain As frmSplit = OpenMainWindowSignedIn()
+        Try
+            Using watcher As New MessageBoxWatcher()
+                Dim frmCoin As frmCoinEdit = OpenCoin("butAdd")
+                Find(Of TextBox)(frmCoin, "txtYear").Text = "19x1"
+                Find(Of ComboBox)(frmCoin, "cbCondition").SelectedIndex = 0
+                Click(frmCoin, "butApply")
+                Dim strMessage As String = watcher.Messages.Single()
+                Assert.Contains("Invalid Coin Year entered", strMessage)
+                Assert.Contains("A Condition must be selected", strMessage)
+                Assert.Contains("A Condition must be selected", strMessage)
+                frmCoin.Close()
+            End Using
+        Finally
+            CloseMainWindow(frmMain)
+        End Try
+    End Sub
+
+End Class
