@@ -58,7 +58,7 @@ Public Class cBaseListForm
         Me.gridList.ParentRowsVisible = False
         Me.gridList.ReadOnly = True
         Me.gridList.Size = New System.Drawing.Size(600, 336)
-        Me.gridList.TabIndex = 7
+        Me.gridList.TabIndex = 15
         '
         'butDetails
         '
@@ -122,6 +122,11 @@ Public Class cBaseListForm
         m_objTableStyle.BackColor = Color.Ivory
         SetupGrid()
         gridList.TableStyles.Add(m_objTableStyle)
+        ' Bound to an empty table first, since Mono's DataGrid needs a data source when it loses
+        ' the focus.
+        Dim objDS As New DataSet
+        objDS.Tables.Add(m_strMappingName)
+        gridList.SetDataBinding(objDS, m_strMappingName)
         DisplayResults()
     End Sub
 
@@ -143,9 +148,10 @@ Public Class cBaseListForm
         Dim objDS As DataSet
 
         ClearGrid()
-        If LoadList(objDS, arrErrors) Then
+        ' An empty list comes back as False with an empty table, which is shown as it is.
+        If LoadList(objDS, arrErrors) OrElse arrErrors.Count = 0 Then
             gridList.SetDataBinding(objDS, m_strMappingName)
-        ElseIf arrErrors.Count > 0 Then
+        Else
             MsgBox(ConvertErrorArrayToString(arrErrors), m_objMsgBoxStyleEntryError, "Coin Vault")
         End If
     End Sub

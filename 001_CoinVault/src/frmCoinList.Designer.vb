@@ -39,7 +39,7 @@ Partial Class frmCoinList
         Me.gridList.ParentRowsVisible = False
         Me.gridList.ReadOnly = True
         Me.gridList.Size = New System.Drawing.Size(720, 400)
-        Me.gridList.TabIndex = 0
+        Me.gridList.TabIndex = 3
         '
         'butDetails
         '

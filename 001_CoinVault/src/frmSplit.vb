@@ -88,6 +88,9 @@ Public Class frmSplit
     Private Sub treeCategories_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles treeCategories.AfterSelect
         treeCategories.CategoryID = CType(e.Node, MyTreeNode).CategoryID
         If Not IsNothing(g_frmCoinList) Then
+            ' The columns are built again too, so the choice read from the registry at sign-in
+            ' shows.
+            g_bReloadGrid = True
             g_frmCoinList.CategoryID = treeCategories.CategoryID
             g_frmCoinList.RefreshScreen()
         End If

@@ -540,7 +540,12 @@ Module modCommon
     ''' Hands the address to the user's browser.
     ''' </summary>
     Public Sub LaunchIE(ByVal strAddress As String)
-        System.Diagnostics.Process.Start(strAddress)
+        ' Windows hands an address to the default browser itself; on Unix xdg-open does.
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            System.Diagnostics.Process.Start("xdg-open", strAddress)
+        Else
+            System.Diagnostics.Process.Start(strAddress)
+        End If
     End Sub
 
     Public Function GetPathForAttachments() As String

@@ -413,6 +413,9 @@ Public Class SqlEngine
                 i = iClose
             ElseIf tok = "+" AndAlso (StringBefore(toks, i) OrElse StringAfter(toks, i)) Then
                 sb.Append("||")
+            ElseIf Char.IsLetter(tok(0)) AndAlso sb.Length > 0 AndAlso Char.IsDigit(sb(sb.Length - 1)) Then
+                ' T-SQL reads "1883order" as a number and a keyword; SQLite needs the space.
+                sb.Append(" ").Append(tok)
             Else
                 sb.Append(tok)
             End If
