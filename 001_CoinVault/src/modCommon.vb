@@ -241,7 +241,7 @@ Module modCommon
         Try
             Dim HKCU As RegistryKey = Registry.CurrentUser.OpenSubKey("SOFTWARE", True)
             Dim HKCUSoftware As RegistryKey = HKCU.OpenSubKey("PribeLix", True)
-            HKCUSoftware.DeleteSubKey("CoinVault")
+            HKCUSoftware.DeleteSubKeyTree("CoinVault")
             Result = True
         Catch ex As Exception
         Finally
