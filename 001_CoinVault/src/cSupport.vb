@@ -137,6 +137,7 @@ Public Class cSupport
             Dim arParam(5) As SqlClient.SqlParameter
             Dim strStoredProc As String = "msdb.dbo.sp_add_jobstep"
             objSQLAccess = New cSQLAccess
+            objSQLAccess.SetDBConnectionString()
 
             arParam(0) = New SqlClient.SqlParameter("@job_name", SqlDbType.VarChar, 30)
             arParam(0).Value = m_strDBBackupJobName
@@ -191,6 +192,7 @@ Public Class cSupport
             Dim arParam(5) As SqlClient.SqlParameter
             Dim strStoredProc As String = "msdb.dbo.sp_add_jobstep"
             objSQLAccess = New cSQLAccess
+            objSQLAccess.SetDBConnectionString()
 
             arParam(0) = New SqlClient.SqlParameter("@job_name", SqlDbType.VarChar, 30)
             arParam(0).Value = m_strDBBackupJobName
@@ -240,6 +242,7 @@ Public Class cSupport
             Dim arParam(1) As SqlClient.SqlParameter
             Dim strStoredProc As String = "msdb.dbo.sp_add_jobserver"
             objSQLAccess = New cSQLAccess
+            objSQLAccess.SetDBConnectionString()
 
             arParam(0) = New SqlClient.SqlParameter("@job_name", SqlDbType.VarChar, 30)
             arParam(0).Value = m_strDBBackupJobName
@@ -445,6 +448,7 @@ Public Class cSupport
             Dim arParam(5) As SqlClient.SqlParameter
             Dim strStoredProc As String = "msdb.dbo.sp_add_jobstep"
             objSQLAccess = New cSQLAccess
+            objSQLAccess.SetDBConnectionString()
 
             arParam(0) = New SqlClient.SqlParameter("@job_name", SqlDbType.VarChar, 30)
             arParam(0).Value = m_strDBRestoreJobName
@@ -496,6 +500,7 @@ Public Class cSupport
             Dim arParam(5) As SqlClient.SqlParameter
             Dim strStoredProc As String = "msdb.dbo.sp_add_jobstep"
             objSQLAccess = New cSQLAccess
+            objSQLAccess.SetDBConnectionString()
 
             arParam(0) = New SqlClient.SqlParameter("@job_name", SqlDbType.VarChar, 30)
             arParam(0).Value = m_strDBRestoreJobName
@@ -544,6 +549,7 @@ Public Class cSupport
             Dim arParam(1) As SqlClient.SqlParameter
             Dim strStoredProc As String = "msdb.dbo.sp_add_jobserver"
             objSQLAccess = New cSQLAccess
+            objSQLAccess.SetDBConnectionString()
 
             arParam(0) = New SqlClient.SqlParameter("@job_name", SqlDbType.VarChar, 30)
             arParam(0).Value = m_strDBRestoreJobName

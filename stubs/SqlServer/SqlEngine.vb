@@ -33,10 +33,12 @@ Public Class SqlEngine
 
     Private m_strFolder As String
     Private m_lock As New Object
+    Private m_jobs As AgentJobs
 
     Public Sub New(ByVal strFolder As String)
         m_strFolder = strFolder
         Directory.CreateDirectory(strFolder)
+        m_jobs = New AgentJobs(Me)
         If FindDatabase("master") Is Nothing Then CreateDatabase("master")
     End Sub
 
@@ -98,7 +100,7 @@ Public Class SqlEngine
 
     Public Function ExecuteProcedure(ByVal strDatabase As String, ByVal strProc As String, ByVal params As List(Of TdsParameter)) As List(Of SqlResult)
         SyncLock m_lock
-            Throw New SqlEngineException("Could not find stored procedure '" & strProc & "'.", 2812)
+            Return m_jobs.Execute(strProc, params)
         End SyncLock
     End Function
 

@@ -5,21 +5,6 @@ Imports CoinVault
 ''' </summary>
 Public Class SearchTests
 
-    Private Shared Sub SaveCoin(ByVal strYear As String, ByVal strMint As String, ByVal iCategoryID As Integer)
-        Dim arrErrors As New ArrayList
-        Dim objCoin As New cCoin
-        objCoin.CoinYear = strYear
-        objCoin.CoinMint = strMint
-        objCoin.CategoryID = iCategoryID
-        objCoin.ConditionID = 4
-        objCoin.ConditionBasisID = 1
-        objCoin.LocationID = 1
-        objCoin.QuantityType = 1
-        objCoin.Quantity = "1"
-        objCoin.TypeID = 1
-        Assert.True(objCoin.CoinUpdate(FormAction.Add, g_iGroupID, g_iAccountID, -1, arrErrors), ConvertErrorArrayToString(arrErrors))
-    End Sub
-
     Private Shared Function Search(ByVal frm As frmCoinSearch, ByVal watcher As MessageBoxWatcher) As String()
         frm.butSearch.PerformClick()
         If IsNothing(frm.gridResults.DataSource) OrElse watcher.Messages.Count > 0 Then Return New String() {}

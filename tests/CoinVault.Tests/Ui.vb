@@ -53,4 +53,22 @@ Public Module Ui
         Return objDS.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("YearMint"))).ToArray()
     End Function
 
+    ''' <summary>
+    ''' Saves a coin through cCoin, as the coin form does.
+    ''' </summary>
+    Public Sub SaveCoin(ByVal strYear As String, ByVal strMint As String, ByVal iCategoryID As Integer)
+        Dim arrErrors As New ArrayList
+        Dim objCoin As New CoinVault.cCoin
+        objCoin.CoinYear = strYear
+        objCoin.CoinMint = strMint
+        objCoin.CategoryID = iCategoryID
+        objCoin.ConditionID = 4
+        objCoin.ConditionBasisID = 1
+        objCoin.LocationID = 1
+        objCoin.QuantityType = 1
+        objCoin.Quantity = "1"
+        objCoin.TypeID = 1
+        Assert.True(objCoin.CoinUpdate(CoinVault.FormAction.Add, CoinVault.g_iGroupID, CoinVault.g_iAccountID, -1, arrErrors), CoinVault.ConvertErrorArrayToString(arrErrors))
+    End Sub
+
 End Module
