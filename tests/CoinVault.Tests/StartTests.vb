@@ -136,4 +136,24 @@ Public Class StartTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub AboutShowsTheTrialAndOpensTheProductSite()
+        InstalledDatabase.EnsureInstalled()
+        Dim strBrowserLog As String = IO.Path.Combine(Environment.GetEnvironmentVariable("HOME"), "browser.log")
+        IO.File.Delete(strBrowserLog)
+        Dim frm As New frmAbout
+        frm.Show()
+        Try
+            Assert.Equal("TRIAL", Find(Of Label)(frm, "lblRegisterNum").Text)
+            Assert.Equal("CoinVault", Find(Of Label)(frm, "lblProdName").Text)
+            Assert.Equal(GetType(frmAbout).Assembly.GetName().Version.ToString(), Find(Of Label)(frm, "lblProdVer").Text)
+            Dim lnk As LinkLabel = Find(Of LinkLabel)(frm, "lnkProdSite")
+            lnk.GetType().GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(lnk, {New LinkLabelLinkClickedEventArgs(Nothing)})
+            WaitFor(Function() IO.File.Exists(strBrowserLog))
+            Assert.Equal(g_strWebSite, IO.File.ReadAllText(strBrowserLog).Trim())
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
 End Class
