@@ -18,7 +18,7 @@ Public Class frmCategoryEdit
     Private m_iFormAction As Integer = FormAction.Add
 
     ''' <summary>
-    ''' Load reads this, so it must be set to an FormAction value before the form is shown.
+    ''' Load reads this, so it must be set to a FormAction value before the form is shown.
     ''' </summary>
     Public Property FormMode() As Integer
         Get
