@@ -28,14 +28,14 @@ Public Class StartTests
             Assert.True(bRegisterShown)
             Assert.Null(g_frmSplit)
         Finally
-            objRegister.DeleteIsolatedStorage()
-            objRegister.StartTrialPeriod("collector", New ArrayList)
+            RestartTrial()
         End Try
     End Sub
 
     <Fact>
     Public Sub ATrialWithDaysLeftOpensTheMainWindow()
         Dim bMainShown As Boolean = False
+        RestartTrial()
         m_bDoLogin = False
         Try
             Using watcher As New MessageBoxWatcher()
@@ -141,6 +141,7 @@ Public Class StartTests
         InstalledDatabase.EnsureInstalled()
         Dim strBrowserLog As String = IO.Path.Combine(Environment.GetEnvironmentVariable("HOME"), "browser.log")
         IO.File.Delete(strBrowserLog)
+        RestartTrial()
         Dim frm As New frmAbout
         frm.Show()
         Try

@@ -54,6 +54,16 @@ Public Module Ui
     End Function
 
     ''' <summary>
+    ''' A new 30-day trial. In one test process both programs share an isolated store, so a test
+    ''' that needs the trial starts it.
+    ''' </summary>
+    Public Sub RestartTrial()
+        Dim objRegister As New CoinVault.cRegister
+        objRegister.DeleteIsolatedStorage()
+        objRegister.StartTrialPeriod("collector", New ArrayList)
+    End Sub
+
+    ''' <summary>
     ''' Saves a coin through cCoin, as the coin form does.
     ''' </summary>
     Public Sub SaveCoin(ByVal strYear As String, ByVal strMint As String, ByVal iCategoryID As Integer)
