@@ -165,7 +165,7 @@ Public Class TdsSession
         Dim strSql As String = Encoding.Unicode.GetString(msg, iHeaders, msg.Length - iHeaders)
         Dim results As List(Of SqlResult)
         Try
-            results = Run(strSql, New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase))
+            results = RunBatch(strSql, New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase))
         Catch ex As SqlEngineException
             WriteError(ex.Number, ex.Message)
             WriteDone(&HFD, DONE_ERROR, 0, 0)
@@ -199,7 +199,7 @@ Public Class TdsSession
                 For i As Integer = 2 To params.Count - 1
                     values(params(i).Name) = params(i).Value
                 Next
-                results = Run(CStr(params(0).Value), values)
+                results = RunBatch(CStr(params(0).Value), values)
             Else
                 results = m_engine.ExecuteProcedure(m_strDatabase, strProc, params)
             End If
@@ -217,7 +217,7 @@ Public Class TdsSession
         WriteDone(&HFE, 0, 0, 0)
     End Sub
 
-    Private Function Run(ByVal strSql As String, ByVal values As Dictionary(Of String, Object)) As List(Of SqlResult)
+    Private Function RunBatch(ByVal strSql As String, ByVal values As Dictionary(Of String, Object)) As List(Of SqlResult)
         Dim strBefore As String = m_strDatabase
         Dim results As List(Of SqlResult) = m_engine.Execute(m_strDatabase, strSql, values)
         If m_strDatabase <> strBefore Then WriteEnvChange(1, m_strDatabase, strBefore)
