@@ -610,7 +610,7 @@ Partial Public Class DataGridEx
             Dim colwidth As Integer
             For col As Integer = vc To dc 'zeichnen der enthaltenen Spaltenköpfe
                 Dim WidthSubst As Integer
-                If col = FirstVisibleColumn Then
+                If col = FirstVisibleColumn AndAlso VisibleRowCount > 0 Then
                     ' The first visible column may be partly scrolled off, so its visible
                     ' width comes from the current row's cell bounds. For example, a right
                     ' edge of 120 with RowHeaderWidth 35 gives leftstop 39 and a width of 80.

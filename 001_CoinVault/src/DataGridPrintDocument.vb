@@ -97,6 +97,12 @@ Public Class DataGridPrintDocument
         ' call the base class method
 
         MyBase.OnPrintPage(ev)
+        ' Mono's printer surface places text in points whatever the page unit, so a printed page
+        ' is drawn in points scaled to the hundredths of an inch that its bounds are given in.
+        If Not PrintController.IsPreview Then
+            ev.Graphics.PageUnit = GraphicsUnit.Point
+            ev.Graphics.ScaleTransform(0.72F, 0.72F)
+        End If
         ' Reset on every page; it stays 0 only when this band reaches the last column, which is
         ' what ends the document below.
         NextFirstCol = 0

@@ -118,9 +118,9 @@ Public Class cBaseListForm
 
 #Region "Methods"
     Private Sub cBaseListForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        m_objTableStyle.MappingName = m_strMappingName
         m_objTableStyle.BackColor = Color.Ivory
         SetupGrid()
+        m_objTableStyle.MappingName = m_strMappingName
         gridList.TableStyles.Add(m_objTableStyle)
         ' Bound to an empty table first, since Mono's DataGrid needs a data source when it loses
         ' the focus.

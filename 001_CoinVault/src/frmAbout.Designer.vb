@@ -34,7 +34,7 @@ Partial Class frmAbout
         Me.lblProdVerHdr.ImageAlign = System.Drawing.ContentAlignment.MiddleRight
         Me.lblProdVerHdr.Location = New System.Drawing.Point(24, 56)
         Me.lblProdVerHdr.Name = "lblProdVerHdr"
-        Me.lblProdVerHdr.Size = New System.Drawing.Size(112, 16)
+        Me.lblProdVerHdr.Size = New System.Drawing.Size(112, 20)
         Me.lblProdVerHdr.TabIndex = 1
         Me.lblProdVerHdr.Text = "Product Version:"
         Me.lblProdVerHdr.TextAlign = System.Drawing.ContentAlignment.MiddleRight
@@ -44,7 +44,7 @@ Partial Class frmAbout
         Me.lblProdVer.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.lblProdVer.Location = New System.Drawing.Point(152, 56)
         Me.lblProdVer.Name = "lblProdVer"
-        Me.lblProdVer.Size = New System.Drawing.Size(168, 16)
+        Me.lblProdVer.Size = New System.Drawing.Size(168, 20)
         Me.lblProdVer.TabIndex = 2
         Me.lblProdVer.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
@@ -68,7 +68,7 @@ Partial Class frmAbout
         Me.lblCompanyHdr.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.lblCompanyHdr.Location = New System.Drawing.Point(24, 96)
         Me.lblCompanyHdr.Name = "lblCompanyHdr"
-        Me.lblCompanyHdr.Size = New System.Drawing.Size(104, 16)
+        Me.lblCompanyHdr.Size = New System.Drawing.Size(104, 20)
         Me.lblCompanyHdr.TabIndex = 6
         Me.lblCompanyHdr.Text = "Developed By:"
         Me.lblCompanyHdr.TextAlign = System.Drawing.ContentAlignment.MiddleRight
@@ -78,7 +78,7 @@ Partial Class frmAbout
         Me.lblCompany.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.lblCompany.Location = New System.Drawing.Point(152, 96)
         Me.lblCompany.Name = "lblCompany"
-        Me.lblCompany.Size = New System.Drawing.Size(168, 16)
+        Me.lblCompany.Size = New System.Drawing.Size(168, 20)
         Me.lblCompany.TabIndex = 7
         '
         'lnkProdSite
@@ -86,7 +86,7 @@ Partial Class frmAbout
         Me.lnkProdSite.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.lnkProdSite.Location = New System.Drawing.Point(64, 168)
         Me.lnkProdSite.Name = "lnkProdSite"
-        Me.lnkProdSite.Size = New System.Drawing.Size(224, 16)
+        Me.lnkProdSite.Size = New System.Drawing.Size(224, 20)
         Me.lnkProdSite.TabIndex = 8
         Me.lnkProdSite.TabStop = True
         Me.lnkProdSite.Text = "Coin Vault Web Site"
@@ -96,7 +96,7 @@ Partial Class frmAbout
         Me.lblRegisterNum.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.lblRegisterNum.Location = New System.Drawing.Point(152, 136)
         Me.lblRegisterNum.Name = "lblRegisterNum"
-        Me.lblRegisterNum.Size = New System.Drawing.Size(168, 16)
+        Me.lblRegisterNum.Size = New System.Drawing.Size(168, 20)
         Me.lblRegisterNum.TabIndex = 10
         '
         'lblRegisterNumHdr
@@ -104,7 +104,7 @@ Partial Class frmAbout
         Me.lblRegisterNumHdr.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.lblRegisterNumHdr.Location = New System.Drawing.Point(24, 136)
         Me.lblRegisterNumHdr.Name = "lblRegisterNumHdr"
-        Me.lblRegisterNumHdr.Size = New System.Drawing.Size(104, 16)
+        Me.lblRegisterNumHdr.Size = New System.Drawing.Size(104, 20)
         Me.lblRegisterNumHdr.TabIndex = 9
         Me.lblRegisterNumHdr.Text = "Registration #:"
         Me.lblRegisterNumHdr.TextAlign = System.Drawing.ContentAlignment.MiddleRight

@@ -263,6 +263,10 @@ Public Class frmCoinEdit
                     butImage1.Text = "Edit Image"
                     m_bImage1Editable = True
                 Else
+                    PictureBox1.Image = Nothing
+                    lblImageTitle1.Text = ""
+                    butImage1.Text = "Add Image"
+                    m_bImage1Editable = False
                     If arrErrors.Count > 0 Then MsgBox(ConvertErrorArrayToString(arrErrors), m_objMsgBoxStyleEntryError, "Coin Vault")
                 End If
                 bitmapImage = Nothing
@@ -274,6 +278,10 @@ Public Class frmCoinEdit
                     butImage2.Text = "Edit Image"
                     m_bImage2Editable = True
                 Else
+                    PictureBox2.Image = Nothing
+                    lblImageTitle2.Text = ""
+                    butImage2.Text = "Add Image"
+                    m_bImage2Editable = False
                     If arrErrors.Count > 0 Then MsgBox(ConvertErrorArrayToString(arrErrors), m_objMsgBoxStyleEntryError, "Coin Vault")
                 End If
                 bitmapImage = Nothing
@@ -285,6 +293,10 @@ Public Class frmCoinEdit
                     butImage3.Text = "Edit Image"
                     m_bImage3Editable = True
                 Else
+                    PictureBox3.Image = Nothing
+                    lblImageTitle3.Text = ""
+                    butImage3.Text = "Add Image"
+                    m_bImage3Editable = False
                     If arrErrors.Count > 0 Then MsgBox(ConvertErrorArrayToString(arrErrors), m_objMsgBoxStyleEntryError, "Coin Vault")
                 End If
                 bitmapImage = Nothing
@@ -451,6 +463,7 @@ Public Class frmCoinEdit
                 ' unsaved-changes prompt in butNext/butPrev still appears.
                 m_bDataChanged = False
                 MsgBox(strMessage, m_objMsgBoxStyleSuccess, "Coin Vault")
+                ContentUpdate = True
             End If
 
             ' The list form, when open, is refreshed after every save attempt, whether it
@@ -469,9 +482,10 @@ Public Class frmCoinEdit
     End Function
 
     Private Sub btnSubmit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSubmit.Click
-        ContentUpdate()
+        Dim bSaved As Boolean = ContentUpdate()
         m_bLoadMode = False 'unset
-        Me.Close()
+        ' A refused save leaves the form open with its input.
+        If bSaved Then Me.Close()
     End Sub
 
     Private Sub butCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butCancel.Click
@@ -536,7 +550,13 @@ Public Class frmCoinEdit
     End Sub
 
     Private Sub butApply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butApply.Click
-        ContentUpdate()
+        ' Once saved, the next save updates the coin in m_iCoinID, whose pictures are stored.
+        If ContentUpdate() Then
+            m_iFormAction = 2
+            m_iImage1FormMode = 6
+            m_iImage2FormMode = 6
+            m_iImage3FormMode = 6
+        End If
         btnSubmit.Enabled = False
         butApply.Enabled = False
         butSaveAndNew.Enabled = False

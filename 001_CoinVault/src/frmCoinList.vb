@@ -90,6 +90,7 @@ Public Class frmCoinList
         Dim objTableStyle As New DataGridTableStyle
         objTableStyle.MappingName = m_strMappingName
         objTableStyle.BackColor = Color.Ivory
+        objTableStyle.HeaderFont = gridList.HeaderFont
 
         AddTextColumn(objTableStyle, True, "ID", "CoinID", 0)
         AddTextColumn(objTableStyle, g_bColYear, "Year", "YearMint", GRID_WIDTH_AMOUNT_COL)
@@ -174,7 +175,7 @@ Public Class frmCoinList
 
     Public Sub PrintGrid()
         If IsNothing(m_objDS) Then Exit Sub
-        gridList.PrintPreview(Nothing, m_objDS.Tables(m_strMappingName), CType(BindingContext(m_objDS, m_strMappingName), CurrencyManager), -1, Nothing)
+        gridList.Print(Nothing, m_objDS.Tables(m_strMappingName), CType(BindingContext(m_objDS, m_strMappingName), CurrencyManager))
     End Sub
 
     ''' <summary>

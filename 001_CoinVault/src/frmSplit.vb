@@ -36,7 +36,7 @@ Public Class frmSplit
         Dim objCoinList As New frmCoinList
         objCoinList.MdiParent = Me
         objCoinList.Show()
-        objCoinList.WindowState = FormWindowState.Maximized
+        objCoinList.Dock = DockStyle.Fill
     End Sub
 
     Private Sub frmSplit_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown

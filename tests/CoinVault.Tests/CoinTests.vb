@@ -42,15 +42,22 @@ Public Class CoinTests
                 Find(Of ComboBox)(frmCoin, "cbLocation").SelectedIndex = 1
                 Click(frmCoin, "btnSubmit")
 
+                ' Apply, a change, then Save: one coin, updated, with its picture stored once.
+                Dim iImages As Integer = CInt(New cSQLAccess().RunSql("select count(*) as N from dbo.CoinImage", "T").Tables(0).Rows(0)("N"))
                 frmCoin = OpenCoin("butAdd")
                 Find(Of TextBox)(frmCoin, "txtYear").Text = "1946"
-                Find(Of TextBox)(frmCoin, "txtMint").Text = "S"
+                Find(Of TextBox)(frmCoin, "txtMint").Text = "D"
                 Find(Of ComboBox)(frmCoin, "cbLocation").SelectedIndex = 2
                 Find(Of TabControl)(frmCoin, "TabImages").SelectedTab = Find(Of TabPage)(frmCoin, "tabImage1")
                 Click(frmCoin, "butImage1")
                 Assert.NotNull(frmCoin.PictureBox1.Image)
+                Click(frmCoin, "butApply")
+                Find(Of TextBox)(frmCoin, "txtMint").Text = "S"
                 Click(frmCoin, "btnSubmit")
                 Assert.Equal({"1921-D", "1946-S"}, ListedCoins())
+                Assert.Equal(iImages + 1, CInt(New cSQLAccess().RunSql("select count(*) as N from dbo.CoinImage", "T").Tables(0).Rows(0)("N")))
+                ' The first row lies below the header that DataGridEx paints.
+                Assert.True(g_frmCoinList.gridList.GetCellBounds(0, 1).Top >= g_frmCoinList.gridList.HeaderFont.Height)
 
                 ' Reopened, the image is read back from CoinImage; the mint is changed.
                 SelectRow("1946-S")
@@ -61,16 +68,19 @@ Public Class CoinTests
                 Click(frmCoin, "btnSubmit")
                 Assert.Equal({"1921-D", "1946-P"}, ListedCoins())
 
+                ' Stepping from the coin with a picture to one without empties the slot.
                 SelectRow("1921-D")
                 frmCoin = OpenCoin("butDetails")
                 Click(frmCoin, "butNext")
                 Assert.Equal("1946", Find(Of TextBox)(frmCoin, "txtYear").Text)
                 Click(frmCoin, "butPrev")
                 Assert.Equal("1921", Find(Of TextBox)(frmCoin, "txtYear").Text)
+                Assert.Null(frmCoin.PictureBox1.Image)
+                Assert.Equal("", Find(Of Label)(frmCoin, "lblImageTitle1").Text)
                 Click(frmCoin, "butDelete")
                 Assert.Equal({"1946-P"}, ListedCoins())
 
-                Assert.Equal({"Entry added", "Entry added", "Entry updated", "Are you sure?", "Coin deleted"}, watcher.Messages.Select(Function(s) s.Trim()))
+                Assert.Equal({"Entry added", "Entry added", "Entry updated", "Entry updated", "Are you sure?", "Coin deleted"}, watcher.Messages.Select(Function(s) s.Trim()))
             End Using
         Finally
             CloseMainWindow(frmMain)
@@ -85,11 +95,14 @@ Public Class CoinTests
                 Dim frmCoin As frmCoinEdit = OpenCoin("butAdd")
                 Find(Of TextBox)(frmCoin, "txtYear").Text = "19x1"
                 Find(Of ComboBox)(frmCoin, "cbCondition").SelectedIndex = 0
-                Click(frmCoin, "butApply")
+                Click(frmCoin, "btnSubmit")
                 Dim strMessage As String = watcher.Messages.Single()
                 Assert.Contains("Invalid Coin Year entered", strMessage)
                 Assert.Contains("A Condition must be selected", strMessage)
                 Assert.Contains("A Condition must be selected", strMessage)
+                ' A refused save leaves the form open with its input.
+                Assert.False(frmCoin.IsDisposed)
+                Assert.Equal("19x1", Find(Of TextBox)(frmCoin, "txtYear").Text)
                 frmCoin.Close()
             End Using
         Finally

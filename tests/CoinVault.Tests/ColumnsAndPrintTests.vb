@@ -2,7 +2,7 @@ Imports CoinVault
 
 ''' <summary>
 ''' Edit > Reports hides coin list columns, remembered in the registry for the next sign-in, and
-''' Actions > Print previews the coin list.
+''' Actions > Print prints the coin list.
 ''' </summary>
 Public Class ColumnsAndPrintTests
 
@@ -44,26 +44,38 @@ Public Class ColumnsAndPrintTests
     End Sub
 
     <Fact>
-    Public Sub PrintPreviewShowsTheListedCoins()
-        Dim objCoin As New cCoin
+    Public Sub PrintSendsTheListedCoinsToThePrinter()
+        ' CUPS's PDF printer writes into the PDF folder of the user's home in the password file.
+        Dim strHome As String = IO.File.ReadAllLines("/etc/passwd").Select(Function(l) l.Split(":"c)).First(Function(p) p(0) = Environment.UserName)(5)
+        Dim strFolder As String = IO.Path.Combine(strHome, "PDF")
+        Dim dtStart As Date = Now.AddSeconds(-1)
         Dim frmMain As frmSplit = OpenMainWindowSignedIn()
-        Dim iPages As Integer = 0
-        Dim iRows As Integer = -1
         Try
+            SaveCoin("1909", "S", 2)
             frmMain.treeCategories.SelectedNode = frmMain.treeCategories.Nodes(0)
             Using watcher As New MessageBoxWatcher()
-                watcher.Answer(Of PrintPreviewDialog)(Sub(f)
-                                                           Dim objDoc As DataGridPrintDocument = CType(f.Document, DataGridPrintDocument)
-                                                           iRows = objDoc.DataTable.Rows.Count
-                                                           AddHandler objDoc.PrintPage, Sub(s, e) iPages += 1
-                                                           f.PrintPreviewControl.InvalidatePreview()
-                                                           WaitFor(Function() iPages > 0)
-                                                           f.Close()
-                                                       End Sub)
-                frmMain.MenuActionsPrint_Click(Nothing, EventArgs.Empty)
+                ' The print dialog is answered with OK, its accept button.
+                watcher.Answer(GetType(CommonDialog).GetNestedType("DialogForm", Reflection.BindingFlags.NonPublic), Sub(f) CType(f.AcceptButton, Button).PerformClick())
+                watcher.Answer(Of PrintPreviewDialog)(Sub(f) f.Close())
+                ShownMenuItem(frmMain, "Actions", "Print").PerformClick()
             End Using
-            Assert.Equal(ListedCoins().Length, iRows)
-            Assert.True(iPages > 0)
+            Dim strPdf As String = Nothing
+            Dim dtEnd As Date = Now.AddSeconds(60)
+            While strPdf Is Nothing AndAlso Now < dtEnd
+                System.Threading.Thread.Sleep(500)
+                If IO.Directory.Exists(strFolder) Then strPdf = IO.Directory.GetFiles(strFolder, "*.pdf").FirstOrDefault(Function(f) IO.File.GetLastWriteTime(f) >= dtStart)
+            End While
+            Assert.NotNull(strPdf)
+            System.Threading.Thread.Sleep(1000)
+            Dim objText As New Process()
+            objText.StartInfo = New ProcessStartInfo("pdftotext", """" & strPdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+            objText.Start()
+            Dim strText As String = objText.StandardOutput.ReadToEnd()
+            objText.WaitForExit()
+            Assert.NotEmpty(ListedCoins())
+            For Each strCoin As String In ListedCoins()
+                Assert.Contains(strCoin, strText)
+            Next
         Finally
             CloseMainWindow(frmMain)
         End Try

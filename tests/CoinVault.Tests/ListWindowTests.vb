@@ -104,6 +104,10 @@ Public Class ListWindowTests
             frmMain.MenuEditUsers_Click(Nothing, EventArgs.Empty)
             Dim frm As frmUserList = Application.OpenForms.OfType(Of frmUserList)().Last()
             Assert.Contains("admin", ListedValues(frm, "LoginName"))
+            ' The grid shows the columns that SetupGrid adds, the ID hidden: no password.
+            Dim objStyle As DataGridTableStyle = frm.gridList.TableStyles(frm.gridList.DataMember)
+            Assert.Equal({"UserID", "FirstName", "LastName", "LoginName", "Enabled"}, objStyle.GridColumnStyles.Cast(Of DataGridColumnStyle).Select(Function(c) c.MappingName))
+            Assert.Equal(0, objStyle.GridColumnStyles("UserID").Width)
             Using watcher As New MessageBoxWatcher()
                 Dim frmEdit As frmUserEdit = OpenEdit(Of frmUserEdit)(frm, "LoginName", Nothing)
                 frmEdit.txtFirstName.Text = "Ann"

@@ -20,7 +20,14 @@ Public Class MessageBoxWatcher
     End Sub
 
     Public Function Answer(Of T As Form)(ByVal action As Action(Of T)) As MessageBoxWatcher
-        m_answers(GetType(T)) = Sub(f) action(CType(f, T))
+        Return Answer(GetType(T), Sub(f) action(CType(f, T)))
+    End Function
+
+    ''' <summary>
+    ''' For a window of a type that cannot be named, such as the form of Mono's print dialog.
+    ''' </summary>
+    Public Function Answer(ByVal objType As Type, ByVal action As Action(Of Form)) As MessageBoxWatcher
+        m_answers(objType) = action
         Return Me
     End Function
 

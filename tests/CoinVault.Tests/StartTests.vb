@@ -70,13 +70,15 @@ Public Class StartTests
             Dim objRoot As TreeNode = frm.treeCategories.Nodes(0)
             Assert.Equal(8, objRoot.Nodes.Count)
             Assert.Contains(objRoot.Nodes.Cast(Of TreeNode)(), Function(n) n.Text = "Quarters" AndAlso n.Nodes.Count = 4)
-            Assert.False(frm.MenuSignIn.Enabled)
-            Assert.True(frm.MenuSignOut.Enabled)
+            Assert.False(ShownMenuItem(frm, "File", "Sign In ...").Enabled)
+            Assert.True(ShownMenuItem(frm, "File", "Sign Out").Enabled)
             Assert.True(g_frmCoinList.butAdd.Enabled)
 
-            frm.MenuSignOut_Click(Nothing, EventArgs.Empty)
+            ShownMenuItem(frm, "File", "Sign Out").PerformClick()
             Assert.Empty(frm.treeCategories.Nodes)
-            Assert.True(frm.MenuSignIn.Enabled)
+            Assert.True(ShownMenuItem(frm, "File", "Sign In ...").Enabled)
+            Assert.False(ShownMenuItem(frm, "Edit", Nothing).Enabled)
+            Assert.False(ShownMenuItem(frm, "Actions", Nothing).Enabled)
             Assert.False(g_frmCoinList.butAdd.Enabled)
             Assert.Equal(0, g_frmCoinList.gridList.BindingContext(g_frmCoinList.gridList.DataSource, g_frmCoinList.gridList.DataMember).Count)
         Finally
@@ -148,8 +150,16 @@ Public Class StartTests
             Assert.Equal("TRIAL", Find(Of Label)(frm, "lblRegisterNum").Text)
             Assert.Equal("CoinVault", Find(Of Label)(frm, "lblProdName").Text)
             Assert.Equal(GetType(frmAbout).Assembly.GetName().Version.ToString(), Find(Of Label)(frm, "lblProdVer").Text)
+            ' Mono draws no text in a label shorter than its text.
+            For Each lbl As Label In frm.Controls.OfType(Of Label)()
+                Assert.True(lbl.Height >= lbl.PreferredHeight, lbl.Name & " is too short for its text")
+            Next
+            ' A click on the link's text, as the mouse gives it.
             Dim lnk As LinkLabel = Find(Of LinkLabel)(frm, "lnkProdSite")
-            lnk.GetType().GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(lnk, {New LinkLabelLinkClickedEventArgs(Nothing)})
+            Dim objClick As New MouseEventArgs(MouseButtons.Left, 1, 10, lnk.Height \ 2, 0)
+            For Each strEvent As String In {"OnMouseDown", "OnMouseUp"}
+                lnk.GetType().GetMethod(strEvent, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(lnk, {objClick})
+            Next
             WaitFor(Function() IO.File.Exists(strBrowserLog))
             Assert.Equal(g_strWebSite, IO.File.ReadAllText(strBrowserLog).Trim())
         Finally

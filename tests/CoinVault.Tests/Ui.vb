@@ -40,6 +40,17 @@ Public Module Ui
         Return frm
     End Function
 
+    ''' <summary>
+    ''' An item of the menu bar that the main window shows (Mono's ActiveMenu), by the texts of
+    ''' its menu and, unless Nothing, of the item under it.
+    ''' </summary>
+    Public Function ShownMenuItem(ByVal frm As Form, ByVal strMenu As String, ByVal strItem As String) As MenuItem
+        Dim objMenu As Menu = CType(GetType(Form).GetProperty("ActiveMenu", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm), Menu)
+        Dim objItem As MenuItem = objMenu.MenuItems.Cast(Of MenuItem).First(Function(m) m.Text = strMenu)
+        If strItem Is Nothing Then Return objItem
+        Return objItem.MenuItems.Cast(Of MenuItem).First(Function(m) m.Text = strItem)
+    End Function
+
     Public Sub CloseMainWindow(ByVal frm As CoinVault.frmSplit)
         CoinVault.m_bUserValidated = False
         frm.Close()
