@@ -101,7 +101,7 @@ Public Class DataGridPrintDocument
         ' is drawn in points scaled to the hundredths of an inch that its bounds are given in.
         If Not PrintController.IsPreview Then
             ev.Graphics.PageUnit = GraphicsUnit.Point
-            ev.Graphics.ScaleTransform(0.72F, 0.72F)
+            ev.Graphics.Transform = New System.Drawing.Drawing2D.Matrix(0.72F, 0, 0, 0.72F, 0, 0)
         End If
         ' Reset on every page; it stays 0 only when this band reaches the last column, which is
         ' what ends the document below.
