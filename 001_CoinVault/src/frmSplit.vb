@@ -36,6 +36,8 @@ Public Class frmSplit
         Dim objCoinList As New frmCoinList
         objCoinList.MdiParent = Me
         objCoinList.Show()
+        ' Docked rather than maximized: for a maximized child Mono shows a copy of this menu
+        ' that sign-in and sign-out never update.
         objCoinList.Dock = DockStyle.Fill
     End Sub
 
