@@ -62,6 +62,14 @@ Public Class frmCoinList
         End If
     End Sub
 
+    ''' <summary>
+    ''' The list stays docked beside the tree: when a maximized window closes, Mono maximizes the
+    ''' next child, and a docked form that is maximized loses its layout.
+    ''' </summary>
+    Private Sub frmCoinList_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+        If WindowState = FormWindowState.Maximized Then WindowState = FormWindowState.Normal
+    End Sub
+
     Private Sub DisplayResults()
         Dim arrErrors As New ArrayList
         Dim objCoin As New cCoin

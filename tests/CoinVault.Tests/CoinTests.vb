@@ -110,4 +110,23 @@ Public Class CoinTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub TheCoinListKeepsItsDockAndAddCoinAfterAMaximizedCoinFormCloses()
+        Dim frmMain As frmSplit = OpenMainWindowSignedIn()
+        Try
+            Dim objArea As MdiClient = frmMain.Controls.OfType(Of MdiClient)().First()
+            Dim frmCoin As frmCoinEdit = OpenCoin("butAdd")
+            ' As the form's maximize button does.
+            frmCoin.WindowState = FormWindowState.Maximized
+            Click(frmCoin, "butCancel")
+            WaitFor(Function() frmCoin.IsDisposed)
+            Assert.Equal(FormWindowState.Normal, g_frmCoinList.WindowState)
+            Dim butAdd As Button = g_frmCoinList.butAdd
+            Assert.True(objArea.RectangleToScreen(objArea.ClientRectangle).Contains(butAdd.RectangleToScreen(butAdd.ClientRectangle)), "Add Coin lies outside the area")
+            OpenCoin("butAdd").Close()
+        Finally
+            CloseMainWindow(frmMain)
+        End Try
+    End Sub
+
 End Class
