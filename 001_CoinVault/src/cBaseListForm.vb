@@ -126,7 +126,7 @@ Public Class cBaseListForm
         ' the focus.
         Dim objDS As New DataSet
         objDS.Tables.Add(m_strMappingName)
-        gridList.SetDataBinding(objDS, m_strMappingName)
+        BindReadOnlyGrid(gridList, objDS, m_strMappingName)
         DisplayResults()
     End Sub
 
@@ -150,7 +150,7 @@ Public Class cBaseListForm
         ClearGrid()
         ' An empty list comes back as False with an empty table, which is shown as it is.
         If LoadList(objDS, arrErrors) OrElse arrErrors.Count = 0 Then
-            gridList.SetDataBinding(objDS, m_strMappingName)
+            BindReadOnlyGrid(gridList, objDS, m_strMappingName)
         Else
             MsgBox(ConvertErrorArrayToString(arrErrors), m_objMsgBoxStyleEntryError, "Coin Vault")
         End If

@@ -65,6 +65,12 @@ Public Class frmCategoryList
         ' Setup the data grid
         SetupGrid()
 
+        ' Bound to an empty table first, since Mono's DataGrid needs a data source when it loses
+        ' the focus.
+        Dim objDS As New DataSet
+        objDS.Tables.Add(m_strMappingName)
+        BindReadOnlyGrid(gridList, objDS, m_strMappingName)
+
       
         ' Run the search and display the results
         DisplayResults()
@@ -106,7 +112,7 @@ Public Class frmCategoryList
                                       arrErrors, _
                                       -1) Then
 
-            gridList.SetDataBinding(objDS, m_strMappingName)
+            BindReadOnlyGrid(gridList, objDS, m_strMappingName)
         Else
             ' A failure that reports no errors shows no message, and the user just sees an empty
             ' grid.
@@ -274,7 +280,8 @@ Public Class frmCategoryList
 
         ' CurrentRowIndex is -1 when there is no current row, for example when the list is empty,
         ' and then nothing opens.
-        If intRow <> -1 Then
+        ' Mono's grid gives 0 for an empty list, so the rows are counted too.
+        If intRow <> -1 AndAlso CType(gridList.DataSource, DataSet).Tables(0).Rows.Count > 0 Then
             dgCell = New DataGridCell
             dgCell.ColumnNumber = 0
             dgCell.RowNumber = intRow

@@ -52,7 +52,7 @@ Public Class frmCoinList
         ' it loses the focus.
         m_objDS = New DataSet
         m_objDS.Tables.Add(m_strMappingName)
-        gridList.SetDataBinding(m_objDS, m_strMappingName)
+        BindReadOnlyGrid(gridList, m_objDS, m_strMappingName)
         If m_bUserValidated Then
             EnableButtons()
             EnableContextMenu()
@@ -77,7 +77,7 @@ Public Class frmCoinList
 
         ClearGrid()
         If objCoin.GetCoins(g_iGroupID, g_iAccountID, 1, objDT, m_objDS, m_strMappingName, arrErrors, m_iCategoryID) Then
-            gridList.SetDataBinding(m_objDS, m_strMappingName)
+            BindReadOnlyGrid(gridList, m_objDS, m_strMappingName)
             If m_iGridRowInitial = InitialGridRow.Bottom Then
                 gridList.CurrentRowIndex = objDT.Rows.Count - 1
             Else
@@ -86,7 +86,7 @@ Public Class frmCoinList
         ElseIf arrErrors.Count > 0 Then
             MsgBox(ConvertErrorArrayToString(arrErrors), m_objMsgBoxStyleEntryError, "Coin Vault")
         ElseIf Not IsNothing(m_objDS) Then
-            gridList.SetDataBinding(m_objDS, m_strMappingName)
+            BindReadOnlyGrid(gridList, m_objDS, m_strMappingName)
         End If
         m_iGridRowInitial = InitialGridRow.Top
     End Sub

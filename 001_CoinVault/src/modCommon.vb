@@ -548,6 +548,15 @@ Module modCommon
         End If
     End Sub
 
+    ''' <summary>
+    ''' Binds a read-only grid to a table of objDS whose view takes no new rows: Mono's DataGrid
+    ''' otherwise edits row 0 of an empty list when it takes the focus, and throws.
+    ''' </summary>
+    Public Sub BindReadOnlyGrid(ByVal objGrid As DataGrid, ByVal objDS As DataSet, ByVal strMember As String)
+        objGrid.SetDataBinding(objDS, strMember)
+        CType(CType(objGrid.BindingContext(objDS, strMember), CurrencyManager).List, DataView).AllowNew = False
+    End Sub
+
     Public Function GetPathForAttachments() As String
         Dim strPathForAttach As String = Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location)
         Dim iPos As Integer = InStr(strPathForAttach, "bin")

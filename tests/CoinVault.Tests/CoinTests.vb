@@ -111,6 +111,21 @@ Public Class CoinTests
     End Sub
 
     <Fact>
+    Public Sub AClickInTheEmptyListOfACategoryWithoutCoinsLeavesAddCoinWorking()
+        Dim frmMain As frmSplit = OpenMainWindowSignedIn()
+        Try
+            ' A category clicked in the tree, which takes the focus, then a click in the grid.
+            frmMain.treeCategories.Select()
+            ChooseCategory(frmMain, "Uncirculated Sets")
+            Assert.Empty(ListedCoins())
+            g_frmCoinList.gridList.Select()
+            OpenCoin("butAdd").Close()
+        Finally
+            CloseMainWindow(frmMain)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TheCoinListKeepsItsDockAndAddCoinAfterAMaximizedCoinFormCloses()
         Dim frmMain As frmSplit = OpenMainWindowSignedIn()
         Try

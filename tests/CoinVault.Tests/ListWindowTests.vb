@@ -134,6 +134,22 @@ Public Class ListWindowTests
     End Sub
 
     <Fact>
+    Public Sub AClickInAnEmptyListWindowLeavesAddWorking()
+        Dim frmMain As frmSplit = OpenMainWindowSignedIn()
+        Try
+            Call New cSQLAccess().RunSql("delete from Links")
+            frmMain.MenuEditLinks_Click(Nothing, EventArgs.Empty)
+            Dim frm As frmLinkList = Application.OpenForms.OfType(Of frmLinkList)().Last()
+            Assert.Empty(ListedValues(frm, "LinkName"))
+            ' A click in the grid gives it the focus.
+            frm.gridList.Select()
+            OpenEdit(Of frmLinkEdit)(frm, "LinkName", Nothing).Close()
+        Finally
+            CloseMainWindow(frmMain)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub LinksAreManagedAndTheLinksWindowOpensThemAndVendorSites()
         Dim strBrowserLog As String = IO.Path.Combine(Environment.GetEnvironmentVariable("HOME"), "browser.log")
         Dim frmMain As frmSplit = OpenMainWindowSignedIn()

@@ -21,6 +21,9 @@ Public Class SearchTests
             Dim frm As New frmCoinSearch
             frm.MdiParent = frmMain
             frm.Show()
+            ' A click in the results before any search, then one in the year box.
+            frm.gridResults.Select()
+            frm.txtYear.Select()
             Using watcher As New MessageBoxWatcher()
                 frm.txtYear.Text = "1883"
                 Assert.Equal({"1883-P", "1883-S"}, Search(frm, watcher))
@@ -37,6 +40,8 @@ Public Class SearchTests
                 frm.cbCategory.SelectedIndex = 0
                 frm.txtYear.Text = "1600"
                 Search(frm, watcher)
+                ' A click in the results that the refused search emptied.
+                frm.gridResults.Select()
                 frm.txtYear.Text = ""
                 frm.txtMint.Text = "X"
                 Search(frm, watcher)

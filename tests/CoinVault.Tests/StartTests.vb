@@ -139,6 +139,37 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub AnEmptyCategoryListTakesAClickAndItsDetailsOpenNothing()
+        Dim bDetailsOpened As Boolean = True
+        Dim objError As Exception = Nothing
+        Dim frmMain As frmSplit = OpenMainWindowSignedIn()
+        Try
+            Call New cSQLAccess().RunSql("delete from Category")
+            Using watcher As New MessageBoxWatcher()
+                watcher.Answer(Of frmCategoryList)(Sub(f)
+                                                       Try
+                                                           ' A click in the grid, then on Details.
+                                                           f.gridList.Select()
+                                                           f.butDetails.Select()
+                                                           f.butDetails.PerformClick()
+                                                           bDetailsOpened = Application.OpenForms.OfType(Of frmCategoryEdit)().Any()
+                                                       Catch ex As Exception
+                                                           objError = ex
+                                                       Finally
+                                                           f.Close()
+                                                       End Try
+                                                   End Sub)
+                frmMain.MenuEditCategories_Click(Nothing, EventArgs.Empty)
+            End Using
+            Assert.True(objError Is Nothing, CStr(If(objError Is Nothing, "", objError.ToString())))
+            Assert.False(bDetailsOpened)
+        Finally
+            CloseMainWindow(frmMain)
+            InstalledDatabase.Install()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AboutShowsTheTrialAndOpensTheProductSite()
         InstalledDatabase.EnsureInstalled()
         Dim strBrowserLog As String = IO.Path.Combine(Environment.GetEnvironmentVariable("HOME"), "browser.log")
