@@ -553,8 +553,8 @@ Module modCommon
     ''' otherwise edits row 0 of an empty list when it takes the focus, and throws.
     ''' </summary>
     Public Sub BindReadOnlyGrid(ByVal objGrid As DataGrid, ByVal objDS As DataSet, ByVal strMember As String)
-        objGrid.SetDataBinding(objDS, strMember)
         CType(CType(objGrid.BindingContext(objDS, strMember), CurrencyManager).List, DataView).AllowNew = False
+        objGrid.SetDataBinding(objDS, strMember)
     End Sub
 
     Public Function GetPathForAttachments() As String
