@@ -122,11 +122,7 @@ Public Class cBaseListForm
         SetupGrid()
         m_objTableStyle.MappingName = m_strMappingName
         gridList.TableStyles.Add(m_objTableStyle)
-        ' Bound to an empty table first, since Mono's DataGrid needs a data source when it loses
-        ' the focus.
-        Dim objDS As New DataSet
-        objDS.Tables.Add(m_strMappingName)
-        BindReadOnlyGrid(gridList, objDS, m_strMappingName)
+        BindReadOnlyGrid(gridList, m_strMappingName)
         DisplayResults()
     End Sub
 

@@ -65,11 +65,8 @@ Public Class frmCategoryList
         ' Setup the data grid
         SetupGrid()
 
-        ' Bound to an empty table first, since Mono's DataGrid needs a data source when it loses
-        ' the focus.
-        Dim objDS As New DataSet
-        objDS.Tables.Add(m_strMappingName)
-        BindReadOnlyGrid(gridList, objDS, m_strMappingName)
+        ' Bind the grid to an empty table until the categories are loaded
+        BindReadOnlyGrid(gridList, m_strMappingName)
 
       
         ' Run the search and display the results

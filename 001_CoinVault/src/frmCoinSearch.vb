@@ -90,11 +90,7 @@ Public Class frmCoinSearch
         BindList(cbPUnits, objLookup.OptionGetLookupValues("PRICING", 2, iIndex, 0), iIndex)
         BindList(cbCUnits, objLookup.OptionGetLookupValues("PRICING", 2, iIndex, 0), iIndex)
         BindList(cbPFrom, New cVendor().OptionGetVendors(2, iIndex, 0), iIndex)
-        ' Bound to an empty table until the first search, since Mono's DataGrid needs a data
-        ' source when it loses the focus.
-        Dim objDS As New DataSet
-        objDS.Tables.Add(m_strMappingName)
-        BindReadOnlyGrid(gridResults, objDS, m_strMappingName)
+        BindReadOnlyGrid(gridResults, m_strMappingName)
     End Sub
 
     Private Sub BindList(ByVal cbList As ComboBox, ByVal objItems As ICollection, ByVal iIndex As Integer)

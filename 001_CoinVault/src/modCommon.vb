@@ -557,6 +557,16 @@ Module modCommon
         objGrid.SetDataBinding(objDS, strMember)
     End Sub
 
+    ''' <summary>
+    ''' Binds a read-only grid to an empty table until its rows are loaded, since Mono's DataGrid
+    ''' needs a data source when it loses the focus.
+    ''' </summary>
+    Public Sub BindReadOnlyGrid(ByVal objGrid As DataGrid, ByVal strMember As String)
+        Dim objDS As New DataSet
+        objDS.Tables.Add(strMember)
+        BindReadOnlyGrid(objGrid, objDS, strMember)
+    End Sub
+
     Public Function GetPathForAttachments() As String
         Dim strPathForAttach As String = Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location)
         Dim iPos As Integer = InStr(strPathForAttach, "bin")

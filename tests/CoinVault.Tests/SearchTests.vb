@@ -7,7 +7,7 @@ Public Class SearchTests
 
     Private Shared Function Search(ByVal frm As frmCoinSearch, ByVal watcher As MessageBoxWatcher) As String()
         frm.butSearch.PerformClick()
-        If IsNothing(frm.gridResults.DataSource) OrElse watcher.Messages.Count > 0 Then Return New String() {}
+        If watcher.Messages.Count > 0 Then Return New String() {}
         Return CType(frm.gridResults.DataSource, DataSet).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("YearMint"))).OrderBy(Function(s) s).ToArray()
     End Function
 
