@@ -27,12 +27,12 @@ Public Class DataGridBoolColumnEx
     End Sub
 
     ''' <summary>
-    ''' Declared Overloads, so the brush is disposed only when this is called through a
-    ''' DataGridBoolColumnEx reference.
+    ''' Overrides the component's disposal, so the brush is disposed whichever reference the
+    ''' column is disposed through.
     ''' </summary>
-    Public Overloads Sub Dispose()
-        MyBase.Dispose()
-        b.Dispose()
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then b.Dispose()
+        MyBase.Dispose(disposing)
     End Sub
 #End Region
 

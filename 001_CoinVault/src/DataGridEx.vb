@@ -197,9 +197,9 @@ Partial Public Class DataGridEx
         ' tables with the same name share one style.
         tblStyle = TableStyles.Item(Table.TableName)
 
+        ' CreateTableStyle also adds the new style to TableStyles.
         If tblStyle Is Nothing Then
             tblStyle = CreateTableStyle(Table)
-            TableStyles.Add(tblStyle)
         End If
 
         GetTblStyle = tblStyle
@@ -466,6 +466,7 @@ Partial Public Class DataGridEx
             ' Show the preview dialog.
             ppv.Document = PrintDocument
             ppv.ShowDialog()
+            ppv.Dispose()
         Catch ex As Exception
             InformationMessage("An error occurred - " & ex.Message)
         End Try
@@ -514,13 +515,15 @@ Partial Public Class DataGridEx
                 ColumnHeadersVisible = True
             Else
                 ' The enlarged font is owned here and disposed before the saved font is
-                ' restored.
-                If Not HeaderFont Is Nothing Then HeaderFont.Dispose()
-                HeaderFont = protOldHeaderFont    'Sic die Font wird von der Grid nur referenziert somit muss man bei eigenen "Referenzierten"
-                protOldHeaderFont = Nothing      'Fonts auch ein Dispose machen, jedoch der referenzierte Font wird von der Elternklasse referenziert
+                ' restored, which happens only when custom headers were on.
+                If protCustomColumnsHeaders Then
+                    HeaderFont.Dispose()
+                    HeaderFont = protOldHeaderFont    'Sic die Font wird von der Grid nur referenziert somit muss man bei eigenen "Referenzierten"
+                    protOldHeaderFont = Nothing  'Fonts auch ein Dispose machen, jedoch der referenzierte Font wird von der Elternklasse referenziert
                 'nicht "disposed" und in einer Verzweigung endet er so müssen wir seine
                 'Referenz kopieren, da wir sonst in der Parentklasse verwaiste referenzen
                 'haben, oder verhältnisse die die Elternklasse nicht erwartet
+                End If
                 CaptionVisible = True
                 ColumnHeadersVisible = True
             End If

@@ -143,8 +143,9 @@ Public Class DataGridPrintDocument
         End If
 
         ' calculate the number of rows to display before starting a new page,
-        ' leaving room for the column headers
-        Dim rowsToDisplay As Integer = CInt(ev.MarginBounds.Height \ rowHeight) - (columnHeight \ rowHeight)
+        ' leaving room for the column headers; each page takes at least one row, so a header
+        ' taller than the page still lets the document end
+        Dim rowsToDisplay As Integer = Math.Max(1, (ev.MarginBounds.Height - columnHeight) \ rowHeight)
 
         Dim rowNumber As Integer
         Dim currentTop As Integer

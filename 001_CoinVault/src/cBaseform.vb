@@ -317,6 +317,7 @@ End Sub
 					Call UserValidatedProcessing()
 				End If
 			End With
+			objLogin.Dispose()
 			objLogin = Nothing
 		Catch
 			' Any failure in the login dialog or post-login steps ends here, after whatever steps
@@ -371,6 +372,7 @@ End Sub
 		' The menu is refreshed only after the modal dialog closes, so it reflects edits made
 		' there. g_frmSplit may be Nothing at this point.
 		frmCatList.ShowDialog()
+		frmCatList.Dispose()
         If Not IsNothing(g_frmSplit) Then g_frmSplit.RefreshMenu()
     End Sub
 
@@ -482,6 +484,7 @@ End Sub
 
 		' Modal and not an MDI child, unlike the list editors.
 		objReports.ShowDialog()
+		objReports.Dispose()
 		objReports = Nothing
     End Sub
 #End Region
@@ -502,6 +505,7 @@ End Sub
 		Dim objAbout As New frmAbout
 
 		objAbout.ShowDialog()
+		objAbout.Dispose()
 		objAbout = Nothing
     End Sub
 
@@ -591,6 +595,10 @@ End Sub
 					End If
 				End If
 			End If
+			If False = IsNothing(objRegistryGridSettingsKey) Then objRegistryGridSettingsKey.Close()
+			If False = IsNothing(objRegistryCoinVaultKey) Then objRegistryCoinVaultKey.Close()
+			If False = IsNothing(objRegistryKey) Then objRegistryKey.Close()
+			objRegistrySoftware.Close()
 		Catch Ex As Exception
 			bStatus = False
 		End Try

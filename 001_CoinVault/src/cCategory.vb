@@ -242,6 +242,7 @@ Public Class cCategory
 				strError &= "Query < " & sqlText & "> "
 			End If
 			strError &= "Function < cCategory.GetCategoryName > "
+			errorList.add(strError)
 		Finally
 			If Not IsNothing(objAccess) Then
 				objAccess = Nothing
@@ -699,6 +700,7 @@ Public Class cCategory
 			errorList.add(strError)
 		Finally
 			If Not IsNothing(sqlConn) Then
+				sqlConn.Close()
 				sqlConn = Nothing
 			End If
 			If Not IsNothing(sqlComm) Then
@@ -761,6 +763,7 @@ Public Class cCategory
 			errorList.add(strError)
 		Finally
 			If Not IsNothing(sqlConn) Then
+				sqlConn.Close()
 				sqlConn = Nothing
 			End If
 			If Not IsNothing(sqlComm) Then

@@ -543,7 +543,7 @@ Public Class cCoin
                     "left outer join Lookup L7 on L7.LookupCode = 'VENDOR' and L7.LookupValue = C.PurchVendorID " & _
                     "where C.groupid = :1 and C.AccountID = :2 :3 :4 "
                 ' The placeholders are plain text replacements, not parameters. :3 receives the
-                ' category or type filter and :4 the sort clause, so each must appear exactly once
+                ' category and type filters and :4 the sort clause, so each must appear exactly once
                 ' in the query text.
                 sqlText = Replace(sqlText, ":1", iGroupID)
                 sqlText = Replace(sqlText, ":2", iAccountID)
@@ -561,7 +561,7 @@ Public Class cCoin
                     If IsNumeric(iTypeID) Then
                         ' Only -1 means no type filter here.
                         If iTypeID <> -1 Then
-                            strWhere = " and C.TypeID = " & CStr(iTypeID)
+                            strWhere = strWhere & " and C.TypeID = " & CStr(iTypeID)
                         End If
                     End If
                 End If
@@ -1552,6 +1552,7 @@ Public Class cCoin
             errorList.Add(errorMsg)
         Finally
             If Not IsNothing(dbConnect) Then
+                dbConnect.Close()
                 dbConnect = Nothing
             End If
             If Not IsNothing(dbCommand) Then
@@ -1719,6 +1720,7 @@ Public Class cCoin
             errorList.Add(errorMsg)
         Finally
             If Not IsNothing(dbConnect) Then
+                dbConnect.Close()
                 dbConnect = Nothing
             End If
             If Not IsNothing(dbCommand) Then
@@ -1791,6 +1793,7 @@ Public Class cCoin
             errorList.Add(errorMsg)
         Finally
             If Not IsNothing(dbDelConnect) Then
+                dbDelConnect.Close()
                 dbDelConnect = Nothing
             End If
             If Not IsNothing(dbDelCommand) Then
@@ -2304,6 +2307,7 @@ Public Class cCoin
             errorList.Add(errorMsg)
         Finally
             If Not IsNothing(dbDelConnect) Then
+                dbDelConnect.Close()
                 dbDelConnect = Nothing
             End If
             If Not IsNothing(dbDelCommand) Then

@@ -160,13 +160,14 @@ Imports System.IO.IsolatedStorage
             ExecuteSQL("master", "drop database [" & Replace(oSQLAccess.DBName, "]", "]]") & "]", oSQLAccess.ConnectionString)
             oSQLAccess = Nothing
 
-            DeleteIsolatedStorage()
-
-            ClearCoinVaultFromRegistry()
-
-        Catch objException As System.Configuration.Install.InstallException
+        Catch objException As Exception
+            ' A server that cannot be reached fails with a SqlException, not an InstallException.
             MsgBox("An error was encountered as CoinVault was trying to remove the CoinVault database. The Uninstall will continue. [" & objException.Message & "]")
         End Try
+
+        DeleteIsolatedStorage()
+
+        ClearCoinVaultFromRegistry()
 
     End Sub
 
@@ -304,9 +305,9 @@ Imports System.IO.IsolatedStorage
         Dim store As IsolatedStorageFile
         Try
             store = IsolatedStorageFile.GetStore(IsolatedStorageScope.User Or IsolatedStorageScope.Assembly, Nothing, Nothing)
-            ' DeleteFile throws when the file is absent. That becomes an InstallException, which
-            ' Uninstall catches before the registry cleanup runs.
-            store.DeleteFile("CoinVault.txt")
+            ' DeleteFile throws when the file is absent, so a file that was never written is left
+            ' alone.
+            If store.GetFileNames("CoinVault.txt").Length > 0 Then store.DeleteFile("CoinVault.txt")
             store = Nothing
 
         Catch ex As Exception

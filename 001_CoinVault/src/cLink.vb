@@ -398,6 +398,7 @@ Public Class cLink
 			errorList.Add(errorDescription)
 		Finally
 			If (Not IsNothing(cn)) Then
+				cn.Close()
 				cn = Nothing
 			End If
 			If (Not IsNothing(cmd)) Then
@@ -464,6 +465,7 @@ Public Class cLink
 			errorList.Add(errorDescription)
 		Finally
 			If (Not IsNothing(cn)) Then
+				cn.Close()
 				cn = Nothing
 			End If
 			If (Not IsNothing(cmd)) Then

@@ -198,6 +198,7 @@ Public Class cLookup
                 strMsg = strMsg & "Query < " & strQuery & "> "
             End If
             strMsg = strMsg & "Function < cLookup.GetLookupName > "
+            errorList.Add(strMsg)
         Finally
             If Not IsNothing(objData) Then
                 objData = Nothing
@@ -445,7 +446,7 @@ Public Class cLookup
 
                     If iFormAction = FormAction.Add Then
 
-                        strSQL = "select count(LookupID) from Lookup where LookupCode = ':1'"
+                        strSQL = "select isnull(max(convert(int,LookupValue)),0) from Lookup where LookupCode = ':1'"
                         strSQL = Replace(strSQL, ":1", Replace(objDict("LookupCode"), "'", "''"))
                         Dim iValue As Integer
                         objData = New cSQLAccess
@@ -457,9 +458,9 @@ Public Class cLookup
                             Exit Function
                         End If
                         objData = Nothing
-                        ' A new entry's value and sort order come from how many rows already
-                        ' share its code. With 3 rows for the code, the new row gets
-                        ' LookupValue 4 and SortOrder 3. Deleting rows changes that count.
+                        ' A new entry's value and sort order come from the highest value its
+                        ' code has. With values 1 to 3 for the code, the new row gets
+                        ' LookupValue 4 and SortOrder 3, also after an earlier row is deleted.
                         objDict("LookupValue") = iValue + 1
                         objDict("SortOrder") = iValue
                         ' SCOPE_IDENTITY() returns the identity created by this insert in this
@@ -529,6 +530,7 @@ Public Class cLookup
             errorList.Add(strMsg)
         Finally
             If Not IsNothing(objCn) Then
+                objCn.Close()
                 objCn = Nothing
             End If
             If Not IsNothing(objCmd) Then
@@ -592,6 +594,7 @@ Public Class cLookup
             errorList.Add(strMsg)
         Finally
             If Not IsNothing(objCn) Then
+                objCn.Close()
                 objCn = Nothing
             End If
             If Not IsNothing(objCmd) Then

@@ -78,6 +78,7 @@ Public Class cSQLAccess
             Else
                 'We couldn't find the db info in the registry
                 m_strConnectionString = "DATABASE=" & g_strDatabaseName & ";" & _
+                "SERVER=" & g_strServerName & ";" & _
                 "UID=sa;" & _
                 "PWD=;"
                 m_strServer = g_strServerName
@@ -89,6 +90,7 @@ Public Class cSQLAccess
             'In this mode we are doing our nightly "unit testing" or in other words
             'autoexecuting unit tests.
             m_strConnectionString = "DATABASE=" & g_strDatabaseName & ";" & _
+            "SERVER=" & g_strServerName & ";" & _
             "UID=sa;" & _
             "PWD=;"
             m_strServer = g_strServerName
@@ -103,6 +105,7 @@ Public Class cSQLAccess
         m_strDBName = sDatabase
         m_strDBUserName = sUsername
         m_strDBPassword = sPassword
+        m_strConnectionString = "DATABASE=" & sDatabase & ";SERVER=" & sServer & ";UID=" & sUsername & ";PWD=" & sPassword & ";"
         m_sqlConnection = New SqlConnection(m_strConnectionString)
     End Sub
     Function OpenConnection(ByRef conn As SqlConnection, ByRef strError As String) As Boolean
@@ -136,6 +139,7 @@ Public Class cSQLAccess
             Disconnect(conn)
         Catch ex As Exception
             RunSql = False
+            If Not conn Is Nothing Then conn.Close()
         End Try
     End Function
     Function RunSql(ByVal strQuery As String, ByRef objDataReader As SqlDataReader) As Boolean
@@ -145,7 +149,8 @@ Public Class cSQLAccess
         sqlConn = New SqlConnection(strConnectionString)
         sqlConn.Open()
         cmd = New SqlCommand(strQuery, sqlConn)
-        objDataReader = cmd.ExecuteReader()
+        objDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+        RunSql = True
     End Function
     Function RunSql1(ByVal strQuery As String, ByVal strTableName As String, ByRef objDT As DataTable) As Boolean
         Dim cmd As SqlCommand
@@ -238,6 +243,7 @@ Public Class cSQLAccess
             RunSqlRtnOneValue = True
         Catch
             RunSqlRtnOneValue = False
+            If Not sqlConn Is Nothing Then sqlConn.Close()
         End Try
     End Function
     Sub ReadMyData(ByVal strQuery As String)

@@ -148,12 +148,13 @@ Public Class cSupport
             arParam(2) = New SqlClient.SqlParameter("@subsystem", SqlDbType.VarChar, 30)
             arParam(2).Value = "TSQL"
 
-            arParam(3) = New SqlClient.SqlParameter("@command", SqlDbType.VarChar, 100)
+            arParam(3) = New SqlClient.SqlParameter("@command", SqlDbType.VarChar, -1)
             ' Brackets around the database name have ']' doubled, and quoted text has "'" doubled.
             ' For example, folder D:\Coin's and database Coins give: BACKUP DATABASE [Coins] TO
-            ' DISK = 'D:\Coin''s\Coins.dat_bak'.
+            ' DISK = 'D:\Coin''s\Coins.dat_bak' WITH INIT. INIT replaces the backup sets in the file,
+            ' so the restore, which reads the first set, gets the latest backup.
             arParam(3).Value = "BACKUP DATABASE [" & Replace(objSQLAccess.DBName, "]", "]]") & "] " & _
-                                "TO DISK = '" & Replace(m_strBackupFilePath, "'", "''") & "\" & Replace(objSQLAccess.DBName, "'", "''") & ".dat_bak'"
+                                "TO DISK = '" & Replace(m_strBackupFilePath, "'", "''") & "\" & Replace(objSQLAccess.DBName, "'", "''") & ".dat_bak' WITH INIT"
 
             arParam(4) = New SqlClient.SqlParameter("@on_success_action", SqlDbType.Int)
             ' Action 3 moves on to the next step when this one succeeds.
@@ -203,9 +204,9 @@ Public Class cSupport
             arParam(2) = New SqlClient.SqlParameter("@subsystem", SqlDbType.VarChar, 30)
             arParam(2).Value = "TSQL"
 
-            arParam(3) = New SqlClient.SqlParameter("@command", SqlDbType.VarChar, 100)
+            arParam(3) = New SqlClient.SqlParameter("@command", SqlDbType.VarChar, -1)
             arParam(3).Value = "BACKUP LOG [" & Replace(objSQLAccess.DBName, "]", "]]") & "] " & _
-                                "TO DISK = '" & Replace(m_strBackupFilePath, "'", "''") & "\" & Replace(objSQLAccess.DBName, "'", "''") & ".log_bak'"
+                                "TO DISK = '" & Replace(m_strBackupFilePath, "'", "''") & "\" & Replace(objSQLAccess.DBName, "'", "''") & ".log_bak' WITH INIT"
 
             arParam(4) = New SqlClient.SqlParameter("@on_success_action", SqlDbType.Int)
             arParam(4).Value = 3
@@ -316,13 +317,11 @@ Public Class cSupport
             End If
 
             ' The order is fixed: the job must exist before its steps and server are added. Each
-            ' helper shows its own errors in a message box and returns False rather than throwing.
-            AddDBBackupJob()
-            AddDBBackupDataJobStep()
-            AddDBBackupLogJobStep()
-            AddDBBackupTargetServer()
-
-            bolReturnValue = True
+            ' helper shows its own errors in a message box and returns False rather than throwing;
+            ' the first failure ends the definition.
+            bolReturnValue = AddDBBackupJob() AndAlso AddDBBackupDataJobStep() AndAlso _
+                AddDBBackupLogJobStep() AndAlso AddDBBackupTargetServer()
+            If Not bolReturnValue Then errorList.Add("The backup job could not be defined.")
 
         Catch objException As Exception
 
@@ -459,12 +458,13 @@ Public Class cSupport
             arParam(2) = New SqlClient.SqlParameter("@subsystem", SqlDbType.VarChar, 30)
             arParam(2).Value = "TSQL"
 
-            arParam(3) = New SqlClient.SqlParameter("@command", SqlDbType.VarChar, 100)
+            arParam(3) = New SqlClient.SqlParameter("@command", SqlDbType.VarChar, -1)
             ' Uses the same quoting as the backup steps. For example, folder D:\Coin's and
             ' database Coins give: Restore DATABASE [Coins] From DISK =
-            ' 'D:\Coin''s\Coins.dat_bak'.
+            ' 'D:\Coin''s\Coins.dat_bak' WITH NORECOVERY, which leaves the database waiting for the
+            ' log restore of the next step.
             arParam(3).Value = "Restore DATABASE [" & Replace(objSQLAccess.DBName, "]", "]]") & "] " & _
-                                "From DISK = '" & Replace(m_strRestoreFilePath, "'", "''") & "\" & Replace(objSQLAccess.DBName, "'", "''") & ".dat_bak'"
+                                "From DISK = '" & Replace(m_strRestoreFilePath, "'", "''") & "\" & Replace(objSQLAccess.DBName, "'", "''") & ".dat_bak' WITH NORECOVERY"
 
             arParam(4) = New SqlClient.SqlParameter("@on_success_action", SqlDbType.Int)
             arParam(4).Value = 3
@@ -511,7 +511,7 @@ Public Class cSupport
             arParam(2) = New SqlClient.SqlParameter("@subsystem", SqlDbType.VarChar, 30)
             arParam(2).Value = "TSQL"
 
-            arParam(3) = New SqlClient.SqlParameter("@command", SqlDbType.VarChar, 100)
+            arParam(3) = New SqlClient.SqlParameter("@command", SqlDbType.VarChar, -1)
             arParam(3).Value = "Restore LOG [" & Replace(objSQLAccess.DBName, "]", "]]") & "] " & _
                                 "From DISK = '" & Replace(m_strRestoreFilePath, "'", "''") & "\" & Replace(objSQLAccess.DBName, "'", "''") & ".log_bak'"
 
@@ -618,14 +618,11 @@ Public Class cSupport
                 errorList.Add("A restore file path must be specified.")
                 Return bolReturnValue
             End If
-            ' Same fixed order as the backup job. Helper failures show a message box and do not
-            ' reach the Catch below.
-            AddDBRestoreJob()
-            AddDBRestoreDataJobStep()
-            AddDBRestoreLogJobStep()
-            AddDBRestoreTargetServer()
-
-            bolReturnValue = True
+            ' Same fixed order as the backup job. Helper failures show a message box, do not
+            ' reach the Catch below, and end the definition.
+            bolReturnValue = AddDBRestoreJob() AndAlso AddDBRestoreDataJobStep() AndAlso _
+                AddDBRestoreLogJobStep() AndAlso AddDBRestoreTargetServer()
+            If Not bolReturnValue Then errorList.Add("The restore job could not be defined.")
 
         Catch objException As Exception
 

@@ -105,27 +105,21 @@ Public Class cUser
                 GoTo ExitProc
             End If
 
-            If strLoginName = "Administrator" And strPassword = "CoinVault" Then
-                strUserID = "0"
+            strTableName = "User"
+            strQuery = _
+                "select loginname,password,UserID from Users where loginname = ':1' " _
+                & " and password = ':2' and enabled = 1"
+            strQuery = Replace(strQuery, ":1", Replace(strLoginName, "'", "''"))
+            strQuery = Replace(strQuery, ":2", Replace(strPassword, "'", "''"))
+
+            oData = New cSQLAccess
+            oDS = oData.RunSql(strQuery, strTableName)
+            oDT = oDS.Tables(strTableName)
+
+            If oDT.Rows.Count = 1 Then
+                strUserID = oDT.Rows(0).Item("UserID").ToString
                 ValidateClientLogin = True
-            Else
-                strTableName = "User"
-                strQuery = _
-                    "select loginname,password,UserID from Users where loginname = ':1' " _
-                    & " and password = ':2' and enabled = 1"
-                strQuery = Replace(strQuery, ":1", Replace(strLoginName, "'", "''"))
-                strQuery = Replace(strQuery, ":2", Replace(strPassword, "'", "''"))
-
-                oData = New cSQLAccess
-                oDS = oData.RunSql(strQuery, strTableName)
-                oDT = oDS.Tables(strTableName)
-
-                If oDT.Rows.Count = 1 Then
-                    strUserID = oDT.Rows(0).Item("UserID").ToString
-                    ValidateClientLogin = True
-                    oDT = Nothing
-                End If
-
+                oDT = Nothing
             End If
 
         Catch ex As Exception
@@ -330,7 +324,8 @@ ExitProc:
             ' if no where data - don't even both to submit the request
 
             If GenerateUserWhere(strWhere, strSearchFor, errorList) Then
-                strWhere = " where " & strWhere
+                ' Every condition starts with " and ", which the first one drops after the where.
+                strWhere = " where " & Mid(strWhere, Len(" and "))
                 vSearchResultsOut = strSearchFor
 
                 If iSortID < 0 Then strSort = " desc"
@@ -422,11 +417,11 @@ ExitProc:
             bAddedWhereData = True
         End If
 
-        If Not m_bEnabled = False Or Not m_bEnabled = True Then
+        If Not m_bEnabled = False And Not m_bEnabled = True Then
             errorList.Add("Invalid value for enabled")
             bValidData = False
         Else
-            strWhere = strWhere & " and Enabled = " & CStr(m_bEnabled) & ""
+            strWhere = strWhere & " and Enabled = " & IIf(m_bEnabled, "1", "0")
             strSearchFor = strSearchFor & "Enabled = " & CStr(m_bEnabled) & ", "
             bAddedWhereData = True
         End If
@@ -589,6 +584,7 @@ ExitProc:
         Finally
 
             If Not IsNothing(conn) Then
+                conn.Close()
                 conn = Nothing
             End If
             If Not IsNothing(cmd) Then
@@ -661,6 +657,7 @@ ExitProc:
         Finally
 
             If Not IsNothing(conn) Then
+                conn.Close()
                 conn = Nothing
             End If
             If Not IsNothing(cmd) Then

@@ -176,25 +176,23 @@ Public Class cUtils
                 bReturn = True
             Else
                 strValue = RemoveVarStringFromString(strValue, "$")
-                ' This copy is taken after "$" is removed but before "." is removed, so it keeps
-                ' the decimal point for the caller.
+                ' This copy is taken after "$" is removed, so it keeps the decimal point for the
+                ' caller.
                 Dim bkStrValue As String = CStr(strValue)
 
-                strValue = RemoveVarStringFromString(strValue, ".")
-
+                ' The amount is range-checked as it stands, so "12", "12.5" and "12.50" are checked
+                ' alike.
                 bReturn = CheckNumeric(strValue, strOut, strNoData, strMin, strMax, bOptional, iErrCode)
-                ' strOut receives the text with "$" removed but the decimal point kept, whether or
-                ' not the check passed, so a failure does not leave strNoData there. For "$12.50"
-                ' the range check sees 1250 and strOut becomes "12.50".
-                strOut = bkStrValue
+                ' strOut receives the text with "$" removed but the decimal point kept when the
+                ' check passes; for "$12.50" it becomes "12.50". A failure leaves strNoData there.
+                If bReturn Then strOut = bkStrValue
             End If
 
         Else
             strValue = RemoveVarStringFromString(strValue, "$")
             Dim bkStrValue As String = CStr(strValue)
-            strValue = RemoveVarStringFromString(strValue, ".")
             bReturn = CheckNumeric(strValue, strOut, strNoData, strMin, strMax, bOptional, iErrCode)
-            strOut = bkStrValue
+            If bReturn Then strOut = bkStrValue
         End If
         Return bReturn
     End Function
@@ -205,17 +203,19 @@ Public Class cUtils
         Dim bGoOn As Boolean
         Dim bryValue1 As Object
 
-        ' Padding makes whole amounts carry two decimal digits before the point is removed: "12"
-        ' and "12." both become "1200". An amount with one decimal digit is not padded, so "12.5"
-        ' becomes "125".
+        ' Padding makes amounts carry two decimal digits before the point is removed: "12" and
+        ' "12." both become "1200", and "12.5" becomes "1250". An empty value stays empty.
         bryValue1 = InStr(1, strValue, ".")
 
-        If bryValue1 = 0 Then       'not if no .
+        If Len(strValue) = 0 Then
+        ElseIf bryValue1 = 0 Then       'not if no .
             strValue = strValue + ".00"
         Else
             Dim strLen As Integer = strValue.length   'length of string
             If bryValue1 = strLen Then
                 strValue = strValue + "00"
+            ElseIf bryValue1 = strLen - 1 Then
+                strValue = strValue + "0"
             End If
         End If
 
@@ -471,17 +471,17 @@ Public Class cUtils
                     bReturn = False
                     iErrCode = 2
                 Else
-                    ' CInt rounds a fractional value before the range test, so "12.5" is compared
-                    ' as 12. Text beyond the Integer range makes CInt throw, and nothing here
-                    ' catches it.
-                    If CInt(strValue) < CInt(strMin) Then
+                    ' A fractional value is rounded before the range test, so "12.5" is compared
+                    ' as 12. The value is read as a Double, so text beyond the Integer range is
+                    ' out of range rather than an overflow.
+                    If Math.Round(CDbl(strValue)) < CInt(strMin) Then
                         strOut = strNoData
                         ' Both limits return code 6, so the caller cannot tell a low value from a
                         ' high one.
                         iErrCode = 6
                         bReturn = False
                     Else
-                        If CInt(strValue) > CInt(strMax) Then
+                        If Math.Round(CDbl(strValue)) > CInt(strMax) Then
                             strOut = strNoData
                             iErrCode = 6
                             bReturn = False
@@ -504,12 +504,12 @@ Public Class cUtils
                     bReturn = False
                     iErrCode = 2
                 Else
-                    If CInt(strValue) < CInt(strMin) Then
+                    If Math.Round(CDbl(strValue)) < CInt(strMin) Then
                         strOut = strNoData
                         iErrCode = 6
                         bReturn = False
                     Else
-                        If CInt(strValue) > CInt(strMax) Then
+                        If Math.Round(CDbl(strValue)) > CInt(strMax) Then
                             strOut = strNoData
                             iErrCode = 6
                             bReturn = False

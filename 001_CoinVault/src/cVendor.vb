@@ -516,9 +516,10 @@ Public Class cVendor
 
 
             If bAllGood Then
-                strSQL = "select VendorID, FirstName,LastName,LoginName,Password,Enabled,FirstName + ' ' + LastName as FullName from Vendors U "
+                strSQL = "select VendorID,CompanyName,Phone,URL,Contact1Name,Contact2Name from Vendor V "
                 If GenerateVendorWhere(strWhere, strSearchFor, errorList) Then
-                    strWhere = " where " & strWhere
+                    ' The condition starts with " and ", which is dropped after the where.
+                    strWhere = " where " & Mid(strWhere, Len(" and "))
                     vSearchResultsOut = strSearchFor
 
                     Dim strOrderBy As String = ""
@@ -573,7 +574,7 @@ Public Class cVendor
     End Function
     ''' <summary>
     ''' Checks m_strCompanyName for a length of 1 to 20 and, when it passes, adds a like clause and
-    ''' a "First Name = ..." summary entry. Returns True only when a clause was added and every
+    ''' a "Company Name = ..." summary entry. Returns True only when a clause was added and every
     ''' check passed. Otherwise the error message is in errorList.
     ''' </summary>
     Private Function GenerateVendorWhere(ByRef strWhereOut As String, ByRef strSearchFor As String, ByRef errorList As System.Collections.ArrayList) As Boolean
@@ -585,21 +586,21 @@ Public Class cVendor
         objUtils = New cUtils
         With objUtils
             If Not .CheckString(m_strCompanyName, strParseOut, "", 1, 20, True, 0) Then
-                errorList.Add("First name must be between 1 and 20 characters")
+                errorList.Add("Company Name must be between 1 and 20 characters")
                 bAllGood = False
             Else
                 ' Single quotes are doubled so the value stays inside the SQL string literal. For
                 ' example, O'Brien becomes like '%O''Brien%'.
-                strWhere = strWhere & " and FirstName like '%" & Replace(CStr(strParseOut), "'", "''") & "%'"
-                strSearchFor = strSearchFor & "First Name = " & strParseOut & ", "
+                strWhere = strWhere & " and CompanyName like '%" & Replace(CStr(strParseOut), "'", "''") & "%'"
+                strSearchFor = strSearchFor & "Company Name = " & strParseOut & ", "
                 bWhereAdded = True
             End If
 
         End With
 
         If bWhereAdded And bAllGood Then
-            ' This strips the trailing ", " from the summary text. For example, "First Name =
-            ' Acme, " (19 characters) becomes "First Name = Acme".
+            ' This strips the trailing ", " from the summary text. For example, "Company Name =
+            ' Acme, " (21 characters) becomes "Company Name = Acme".
             If Len(strSearchFor) > 7 Then
                 strSearchFor = Microsoft.VisualBasic.Left(strSearchFor, Len(strSearchFor) - 2)
             End If
@@ -818,6 +819,7 @@ Public Class cVendor
             errorList.Add(strError)
         Finally
             If Not IsNothing(conHR) Then
+                conHR.Close()
                 conHR = Nothing
             End If
             If Not IsNothing(cmdCreate) Then
@@ -885,6 +887,7 @@ Public Class cVendor
             errorList.Add(strError)
         Finally
             If Not IsNothing(conHR) Then
+                conHR.Close()
                 conHR = Nothing
             End If
             If Not IsNothing(cmdDelete) Then

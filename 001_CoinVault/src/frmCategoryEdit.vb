@@ -167,6 +167,8 @@ Public Class frmCategoryEdit
                 MsgBox("Category deleted", modCommon.m_objMsgBoxStyleSuccess, "Coin Vault")
 
                 Me.Close()
+            Else
+                MsgBox(modCommon.ConvertErrorArrayToString(objErrors), modCommon.m_objMsgBoxStyleEntryError, "Coin Vault")
             End If
 
             objCategory = Nothing

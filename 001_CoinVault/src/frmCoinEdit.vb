@@ -195,6 +195,9 @@ Public Class frmCoinEdit
 
             butDelete.Enabled = False
             m_bDataChanged = False
+            m_iImage1FormMode = 6
+            m_iImage2FormMode = 6
+            m_iImage3FormMode = 6
             cbPDate.ShowCheckBox = True
             cbCDate.ShowCheckBox = True
 
@@ -523,7 +526,11 @@ Public Class frmCoinEdit
     ''' current values for the next entry.
     ''' </summary>
     Private Sub butSaveAndNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butSaveAndNew.Click
-        ContentUpdate()
+        ' A refused save leaves the form with its input.
+        If Not ContentUpdate() Then
+            m_bLoadMode = False 'unset
+            Exit Sub
+        End If
         ' Mode 1 and an ID of -1 make the next save add a new coin instead of overwriting the one
         ' just saved.
         m_iFormAction = 1
@@ -597,11 +604,16 @@ Public Class frmCoinEdit
         If objImageEdit.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             ' Reached only on OK, so the attachment for this slot must be filled by then.
             Dim strFile As String = arrAttachments(iSlot - 1).FileName
-            ' A Bitmap built from a path keeps that file open for as long as the image is alive.
-            Dim bitmapImage1 As New Bitmap(strFile)
+            ' A Bitmap built from a path keeps that file open for as long as the image is alive, so
+            ' the slot gets a copy.
+            Dim bitmapImage1 As Bitmap
+            Using bitmapFile As New Bitmap(strFile)
+                bitmapImage1 = New Bitmap(bitmapFile)
+            End Using
 
             Select Case iSlot
                 Case 1
+                    If PictureBox1.Image IsNot Nothing Then PictureBox1.Image.Dispose()
                     PictureBox1.Image = bitmapImage1
                     lblImageTitle1.Text = arrAttachments(iSlot - 1).Description
                     butImage1.Text = "Edit Image"
@@ -611,6 +623,7 @@ Public Class frmCoinEdit
                     m_iImage1FormMode = objImageEdit.FormMode
                     PictureBox1.Show()
                 Case 2
+                    If PictureBox2.Image IsNot Nothing Then PictureBox2.Image.Dispose()
                     PictureBox2.Image = bitmapImage1
                     lblImageTitle2.Text = arrAttachments(iSlot - 1).Description
                     butImage2.Text = "Edit Image"
@@ -618,6 +631,7 @@ Public Class frmCoinEdit
                     m_iImage2FormMode = objImageEdit.FormMode
                     PictureBox2.Show()
                 Case 3
+                    If PictureBox3.Image IsNot Nothing Then PictureBox3.Image.Dispose()
                     PictureBox3.Image = bitmapImage1
                     lblImageTitle3.Text = arrAttachments(iSlot - 1).Description
                     butImage3.Text = "Edit Image"
@@ -626,8 +640,9 @@ Public Class frmCoinEdit
                     PictureBox3.Show()
             End Select
             bitmapImage1 = Nothing
-            ' A picture change does not go through EnableButtons, so the buttons are enabled here
-            ' directly. m_bDataChanged is left as it was.
+            ' A picture change does not go through EnableButtons, so the buttons are enabled and
+            ' the change is noted here directly.
+            m_bDataChanged = True
             btnSubmit.Enabled = True
             butApply.Enabled = True
             butSaveAndNew.Enabled = True

@@ -155,6 +155,10 @@ Public Class frmReports
    strError &= "Error source < " & objException.Source() & " > " & Chr(13) & Chr(10)
    MsgBox(strError, m_objMsgBoxStyleAppError, "Coin Vault")
   Finally
+   If Not IsNothing(objRegSW) Then objRegSW.Close()
+   If Not IsNothing(objCoinVault) Then objCoinVault.Close()
+   If Not IsNothing(objPribeLix) Then objPribeLix.Close()
+   If Not IsNothing(objRegKey) Then objRegKey.Close()
    objRegSW = Nothing
    objCoinVault = Nothing
    objPribeLix = Nothing

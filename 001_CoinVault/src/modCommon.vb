@@ -276,6 +276,9 @@ Module modCommon
             strMessage = strMessage & "Error source < " & ex.Source & " > " & vbCrLf
             MsgBox(strMessage, m_objMsgBoxStyleAppError, APP_TITLE)
         Finally
+            If Not IsNothing(HKCUSoftwareESP) Then HKCUSoftwareESP.Close()
+            If Not IsNothing(HKCUSoftware) Then HKCUSoftware.Close()
+            If Not IsNothing(HKCU) Then HKCU.Close()
             HKCUSoftwareESP = Nothing
             HKCUSoftware = Nothing
             HKCU = Nothing
@@ -484,9 +487,9 @@ Module modCommon
             datFrom = month & "/" & day & "/" & year
             datFromOut = datFrom & " 12:00 AM"
             datTo = month & "/" & day & "/" & year
-            datToOut = datTo & " 11:59 PM"
+            datToOut = datTo & " 11:59:59 PM"
             strWhere = " BETWEEN '" & datFrom & " 12:00 AM' AND '" & _
-                                datTo & " 11:59 PM'"
+                                datTo & " 11:59:59 PM'"
             strSearchFor = " Date between: " & datFrom & " and " & datTo
             Result = True
 
@@ -496,9 +499,9 @@ Module modCommon
                 datFrom = "01/01/" & theDateStr
                 datFromOut = datFrom & " 12:00 AM"
                 datTo = "12/31/" & theDateStr
-                datToOut = datTo & " 11:59 PM"
+                datToOut = datTo & " 11:59:59 PM"
                 strWhere = " BETWEEN '" & datFrom & " 12:00 AM' AND '" & _
-                                    datTo & " 11:59 PM'"
+                                    datTo & " 11:59:59 PM'"
                 strSearchFor = " Date between: " & datFrom & " and " & datTo
                 Result = True
             End If
@@ -521,10 +524,10 @@ Module modCommon
             day = DateAndTime.Day(CType(strDateTo, DateTime))
 
             datTo = month & "/" & day & "/" & year
-            datToOut = datTo & " 11:59 PM"
+            datToOut = datTo & " 11:59:59 PM"
 
             strWhere = " BETWEEN '" & datFrom & " 12:00 AM' AND '" & _
-                                datTo & " 11:59 PM'"
+                                datTo & " 11:59:59 PM'"
 
             strSearchFor = " Date between: " & datFrom & " and " & datTo
             Result = True
@@ -569,9 +572,10 @@ Module modCommon
 
     Public Function GetPathForAttachments() As String
         Dim strPathForAttach As String = Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location)
-        Dim iPos As Integer = InStr(strPathForAttach, "bin")
+        ' The cut is made at the last folder named bin, not at the letters inside another name.
+        Dim iPos As Integer = InStrRev(strPathForAttach & Path.DirectorySeparatorChar, Path.DirectorySeparatorChar & "bin" & Path.DirectorySeparatorChar)
         If iPos > 0 Then
-            strPathForAttach = Left(strPathForAttach, iPos - 1)
+            strPathForAttach = Left(strPathForAttach, iPos)
         End If
         If Not strPathForAttach.EndsWith("\") Then
             strPathForAttach = strPathForAttach & "\"

@@ -256,6 +256,9 @@ Module modCommon
             strError = strError & "Error source < " & exp.Source & " > " & ControlChars.NewLine
             MsgBox(strError, m_objMsgBoxStyleAppError, APP_TITLE)
         Finally
+            If Not IsNothing(objSubKey3) Then objSubKey3.Close()
+            If Not IsNothing(objSubKey2) Then objSubKey2.Close()
+            If Not IsNothing(objSubKey1) Then objSubKey1.Close()
             objSubKey3 = Nothing
             objSubKey2 = Nothing
             objSubKey1 = Nothing
@@ -286,8 +289,11 @@ Module modCommon
                     strUserID = objSubKey3.GetValue("UserID").ToString
                     strPassword = DecryptData(strEncrPwd, ENCRYPTION_KEY)
                     blnOK = True
+                    objSubKey3.Close()
                 End If
+                objSubKey2.Close()
             End If
+            objSubKey1.Close()
         Catch exp As Exception
             blnOK = False
             'this error is not displayed on screen; if it occurs we will be asking user for login again.
@@ -445,9 +451,9 @@ Module modCommon
             strFromDateFormatted = iMonth & "/" & iDay & "/" & iYear
             datFromOut = strFromDateFormatted & " 12:00 AM"
             strToDateFormatted = iMonth & "/" & iDay & "/" & iYear
-            datToOut = strToDateFormatted & " 11:59 PM"
+            datToOut = strToDateFormatted & " 11:59:59 PM"
 
-            strWhere = " BETWEEN '" & strFromDateFormatted & " 12:00 AM' AND '" & strToDateFormatted & " 11:59 PM'"
+            strWhere = " BETWEEN '" & strFromDateFormatted & " 12:00 AM' AND '" & strToDateFormatted & " 11:59:59 PM'"
             strSearchFor = " Date between: " & strFromDateFormatted & " and " & strToDateFormatted
             bSuccess = True
         ElseIf iOption = SearchDateOptions.Year Then
@@ -459,9 +465,9 @@ Module modCommon
                 strFromDateFormatted = "01/01/" & strYear
                 datFromOut = strFromDateFormatted & " 12:00 AM"
                 strToDateFormatted = "12/31/" & strYear
-                datToOut = strToDateFormatted & " 11:59 PM"
+                datToOut = strToDateFormatted & " 11:59:59 PM"
 
-                strWhere = " BETWEEN '" & strFromDateFormatted & " 12:00 AM' AND '" & strToDateFormatted & " 11:59 PM'"
+                strWhere = " BETWEEN '" & strFromDateFormatted & " 12:00 AM' AND '" & strToDateFormatted & " 11:59:59 PM'"
                 strSearchFor = " Date between: " & strFromDateFormatted & " and " & strToDateFormatted
                 bSuccess = True
             End If
@@ -484,9 +490,9 @@ Module modCommon
             iDay = DateAndTime.Day(CType(strDateTo, Date))
 
             strToDateFormatted = iMonth & "/" & iDay & "/" & iYear
-            datToOut = strToDateFormatted & " 11:59 PM"
+            datToOut = strToDateFormatted & " 11:59:59 PM"
 
-            strWhere = " BETWEEN '" & strFromDateFormatted & " 12:00 AM' AND '" & strToDateFormatted & " 11:59 PM'"
+            strWhere = " BETWEEN '" & strFromDateFormatted & " 12:00 AM' AND '" & strToDateFormatted & " 11:59:59 PM'"
             strSearchFor = " Date between: " & strFromDateFormatted & " and " & strToDateFormatted
             bSuccess = True
         ElseIf iOption = SearchDateOptions.AllDates Then
@@ -504,8 +510,9 @@ Module modCommon
         Dim iBinPos As Integer
 
         sPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
-        iBinPos = InStr(sPath, "bin")
-        sPath = If(iBinPos > 0, Left(sPath, iBinPos - 1), sPath)
+        ' The cut is made at the last folder named bin, not at the letters inside another name.
+        iBinPos = InStrRev(sPath & System.IO.Path.DirectorySeparatorChar, System.IO.Path.DirectorySeparatorChar & "bin" & System.IO.Path.DirectorySeparatorChar)
+        sPath = If(iBinPos > 0, Left(sPath, iBinPos), sPath)
         sPath &= If(sPath.EndsWith("\"), "", "\")
         sPath &= "Attachments"
         If Not System.IO.Directory.Exists(sPath) Then

@@ -13,11 +13,11 @@ Public Class BackupTests
     End Function
 
     <Fact>
-    Public Sub ARestoreBringsBackTheCoinsOfTheBackup()
+    Public Sub ARestoreBringsBackTheCoinsOfTheLatestBackup()
         InstalledDatabase.EnsureInstalled()
         SaveCoin("1921", "S", 22)
-        Dim iBefore As Integer = CoinCount()
-        Dim strFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "cvbackup")
+        ' A folder of an ordinary length, 55 characters.
+        Dim strFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "coinvault-backups", "nightly backups of the collection")
         IO.Directory.CreateDirectory(strFolder)
         IO.File.Delete(IO.Path.Combine(strFolder, "CoinVault.dat_bak"))
         Dim arrErrors As New ArrayList
@@ -28,7 +28,11 @@ Public Class BackupTests
             Assert.True(objSupport.StartDBBackupJob())
             Assert.True(IO.File.Exists(IO.Path.Combine(strFolder, "CoinVault.dat_bak")))
 
-            SaveCoin("1922", "D", 22)
+            ' A second backup is the one that a restore brings back.
+            SaveCoin("1922", "S", 22)
+            Dim iBefore As Integer = CoinCount()
+            Assert.True(objSupport.StartDBBackupJob())
+            SaveCoin("1923", "D", 22)
             Assert.Equal(iBefore + 1, CoinCount())
 
             objSupport.RestoreFilePath = strFolder
@@ -37,6 +41,11 @@ Public Class BackupTests
             Assert.Equal(iBefore, CoinCount())
             Assert.Empty(watcher.Messages)
             Assert.Empty(arrErrors)
+
+            ' A job that is defined already is not defined again, and the caller hears of it.
+            Assert.False(objSupport.CreateDBBackupJob(arrErrors))
+            Assert.Contains("already exists", watcher.Messages.Single())
+            Assert.Equal({"The backup job could not be defined."}, arrErrors.Cast(Of String))
         End Using
     End Sub
 

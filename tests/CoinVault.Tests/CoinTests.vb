@@ -73,14 +73,23 @@ Public Class CoinTests
                 frmCoin = OpenCoin("butDetails")
                 Click(frmCoin, "butNext")
                 Assert.Equal("1946", Find(Of TextBox)(frmCoin, "txtYear").Text)
+                ' A changed picture is an unsaved change that stepping asks about, and it is not
+                ' saved with the coin stepped to.
+                Find(Of TabControl)(frmCoin, "TabImages").SelectedTab = Find(Of TabPage)(frmCoin, "tabImage1")
+                Click(frmCoin, "butImage1")
                 Click(frmCoin, "butPrev")
                 Assert.Equal("1921", Find(Of TextBox)(frmCoin, "txtYear").Text)
                 Assert.Null(frmCoin.PictureBox1.Image)
                 Assert.Equal("", Find(Of Label)(frmCoin, "lblImageTitle1").Text)
+                Find(Of TextBox)(frmCoin, "txtMint").Text = "S"
+                Click(frmCoin, "btnSubmit")
+                Assert.Equal(iImages + 1, CInt(New cSQLAccess().RunSql("select count(*) as N from dbo.CoinImage", "T").Tables(0).Rows(0)("N")))
+                SelectRow("1921-S")
+                frmCoin = OpenCoin("butDetails")
                 Click(frmCoin, "butDelete")
                 Assert.Equal({"1946-P"}, ListedCoins())
 
-                Assert.Equal({"Entry added", "Entry added", "Entry updated", "Entry updated", "Are you sure?", "Coin deleted"}, watcher.Messages.Select(Function(s) s.Trim()))
+                Assert.Equal({"Entry added", "Entry added", "Entry updated", "Entry updated", "Your change(s) have NOT been saved. Do you still wish to exit this page without saving your change(s)?", "Entry updated", "Are you sure?", "Coin deleted"}, watcher.Messages.Select(Function(s) s.Trim()))
             End Using
         Finally
             CloseMainWindow(frmMain)
@@ -103,11 +112,49 @@ Public Class CoinTests
                 ' A refused save leaves the form open with its input.
                 Assert.False(frmCoin.IsDisposed)
                 Assert.Equal("19x1", Find(Of TextBox)(frmCoin, "txtYear").Text)
+                ' So does a refused Save and New.
+                Click(frmCoin, "butSaveAndNew")
+                Assert.Equal(2, watcher.Messages.Count)
+                Assert.Equal("19x1", Find(Of TextBox)(frmCoin, "txtYear").Text)
                 frmCoin.Close()
             End Using
         Finally
             CloseMainWindow(frmMain)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub YearsAndAmountsAreCheckedByTheirValue()
+        InstalledDatabase.EnsureInstalled()
+        Dim arrErrors As New ArrayList
+        Dim objCoin As New cCoin
+        objCoin.CoinYear = "99999999999"
+        objCoin.CoinMint = "S"
+        objCoin.CategoryID = 39
+        objCoin.ConditionID = 4
+        objCoin.ConditionBasisID = 1
+        objCoin.LocationID = 1
+        objCoin.QuantityType = 1
+        objCoin.Quantity = "1"
+        objCoin.TypeID = 1
+        Assert.False(objCoin.CoinUpdate(FormAction.Add, g_iGroupID, g_iAccountID, -1, arrErrors))
+        Assert.Equal("Invalid Coin Year entered", ConvertErrorArrayToString(arrErrors).Trim())
+
+        ' One amount written with one decimal digit or with two is the same amount.
+        objCoin.CoinYear = "1964"
+        For Each strPrice As String In {"$ 100000.5", "$ 100000.50"}
+            arrErrors.Clear()
+            objCoin.PurchasePrice = strPrice
+            Assert.True(objCoin.CoinUpdate(FormAction.Add, g_iGroupID, g_iAccountID, -1, arrErrors), ConvertErrorArrayToString(arrErrors))
+        Next
+
+        ' Amounts counted in cents: one decimal digit is padded, and empty is no amount.
+        Dim vOut As Object = Nothing
+        Dim iErrCode As Integer
+        Assert.True(New cUtils().RequestMoneyAsNumber1("12.5", vOut, "", 1, 7, False, iErrCode))
+        Assert.Equal("1250", vOut)
+        Assert.False(New cUtils().RequestMoneyAsNumber1("", vOut, "none", 1, 7, False, iErrCode))
+        Assert.Equal({"none", "3"}, {CStr(vOut), CStr(iErrCode)})
     End Sub
 
     <Fact>

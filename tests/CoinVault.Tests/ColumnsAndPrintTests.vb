@@ -44,6 +44,36 @@ Public Class ColumnsAndPrintTests
     End Sub
 
     <Fact>
+    Public Sub AColumnOfATableWithoutStyleIsSizedAndAPageWithRoomForNoRowStillEndsThePrint()
+        Dim objTable As New DataTable("Coins")
+        objTable.Columns.Add("YearMint")
+        For Each strCoin As String In {"1909-S", "1921-D", "1946-P"}
+            objTable.Rows.Add(strCoin)
+        Next
+        Using objGrid As New DataGridEx
+            objGrid.SetColumnSize(objTable, "YearMint", 80)
+            Assert.Equal(80, objGrid.TableStyles("Coins").GridColumnStyles("YearMint").Width)
+            ' Switching custom headers off while they are off leaves the header font as it was.
+            objGrid.CustomColumnHeaders = False
+            Assert.True(objGrid.HeaderFont.GetHeight() > 0)
+
+            ' A page that holds the header and less than one row prints a row a page.
+            objGrid.BindingContext = New BindingContext
+            Dim objDocument As New DataGridPrintDocument(objGrid, Nothing, objTable, CType(objGrid.BindingContext(objTable), CurrencyManager), -1, Nothing)
+            objDocument.PrintController = New System.Drawing.Printing.PreviewPrintController
+            objDocument.DefaultPageSettings.PaperSize = New System.Drawing.Printing.PaperSize("Strip", 400, objGrid.TableStyles("Coins").PreferredRowHeight + 20)
+            objDocument.DefaultPageSettings.Margins = New System.Drawing.Printing.Margins(10, 10, 10, 10)
+            Dim iPages As Integer = 0
+            AddHandler objDocument.PrintPage, Sub(s, e)
+                                                  iPages += 1
+                                                  If iPages > 10 Then e.Cancel = True
+                                              End Sub
+            objDocument.Print()
+            Assert.Equal(3, iPages)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PrintSendsTheListedCoinsToThePrinter()
         ' CUPS's PDF printer writes into the PDF folder of the user's home in the password file.
         Dim strHome As String = IO.File.ReadAllLines("/etc/passwd").Select(Function(l) l.Split(":"c)).First(Function(p) p(0) = Environment.UserName)(5)

@@ -19,6 +19,24 @@ Public Class DataAccessTests
 
         Assert.Contains("Nope", Assert.Throws(Of SqlException)(Function() New cSQLAccess().RunSql("select Nope from Users", "Users")).Message)
         Assert.Contains("Nowhere", Assert.Throws(Of SqlException)(Function() New cSQLAccess().RunSql("select * from Nowhere", "T")).Message)
+
+        ' The reader overload reports its success.
+        Dim objReader As SqlDataReader = Nothing
+        Assert.True(New cSQLAccess().RunSql("select LoginName from Users", objReader))
+        Assert.True(objReader.Read())
+        objReader.Close()
+    End Sub
+
+    <Fact>
+    Public Sub AnAccessBuiltFromServerDatabaseAndLoginUsesThem()
+        InstalledDatabase.EnsureInstalled()
+        Dim strConnection As String = New cSQLAccess().ConnectionString
+        Try
+            Assert.Contains("Nowhere", Assert.Throws(Of SqlException)(Function() New cSQLAccess(InstalledDatabase.Server, "Nowhere", "sa", "").RunSql("select 1 as N", "T")).Message)
+        Finally
+            ' The connection string constructor puts back the one that every access shares.
+            Dim objRestore As New cSQLAccess(strConnection)
+        End Try
     End Sub
 
 End Class

@@ -42,4 +42,29 @@ Public Class InstallTests
         InstalledDatabase.Install()
     End Sub
 
+    <Fact>
+    Public Sub UninstallWithTheServerOutOfReachStillRemovesTheSettings()
+        Dim strServer, strDB, strUser, strPwd As String
+        InstalledDatabase.EnsureInstalled()
+        ' Port 1 on this machine: nothing listens there.
+        CreateDBSettingsInRegistry("127.0.0.1,1", "CoinVault", "sa", "")
+        Try
+            Using watcher As New MessageBoxWatcher()
+                InstalledDatabase.Uninstall()
+                Assert.Contains("The Uninstall will continue", watcher.Messages.Single())
+            End Using
+            Assert.False(ReadDBSettingsFromRegistry(strServer, strDB, strUser, strPwd))
+            Assert.Equal(0, New cRegister().NumDaysLeftInTrial())
+
+            ' With no trial file left, a second uninstall still removes the settings.
+            CreateDBSettingsInRegistry("127.0.0.1,1", "CoinVault", "sa", "")
+            Using watcher As New MessageBoxWatcher()
+                InstalledDatabase.Uninstall()
+            End Using
+            Assert.False(ReadDBSettingsFromRegistry(strServer, strDB, strUser, strPwd))
+        Finally
+            InstalledDatabase.Install()
+        End Try
+    End Sub
+
 End Class

@@ -45,10 +45,22 @@ Public Class ListWindowTests
                 frmEdit = OpenEdit(Of frmLookupEdit)(frm, "LookupName", "Cleaned")
                 frmEdit.txtName.Text = "Cleaned Surface"
                 frmEdit.butSubmit.PerformClick()
+                ' An entry added after an earlier one is deleted takes a value of its own.
+                frmEdit = OpenEdit(Of frmLookupEdit)(frm, "LookupName", Nothing)
+                frmEdit.txtName.Text = "Toned"
+                frmEdit.butSubmit.PerformClick()
                 frmEdit = OpenEdit(Of frmLookupEdit)(frm, "LookupName", "Cleaned Surface")
                 frmEdit.butDelete.PerformClick()
+                frmEdit = OpenEdit(Of frmLookupEdit)(frm, "LookupName", Nothing)
+                frmEdit.txtName.Text = "Holed"
+                frmEdit.butSubmit.PerformClick()
+                Assert.Equal({"13", "14"}, ListedValues(frm, "LookupValue").Skip(11))
+                For Each strName As String In {"Toned", "Holed"}
+                    frmEdit = OpenEdit(Of frmLookupEdit)(frm, "LookupName", strName)
+                    frmEdit.butDelete.PerformClick()
+                Next
                 Assert.Equal(11, ListedValues(frm, "LookupName").Length)
-                Assert.Equal({"Lookup Name must be between 1 and 50 characters", "Entry added", "Entry updated", "Are you sure?", "Entry deleted"}, watcher.Messages.Select(Function(s) s.Trim()))
+                Assert.Equal({"Lookup Name must be between 1 and 50 characters", "Entry added", "Entry updated", "Entry added", "Are you sure?", "Entry deleted", "Entry added", "Are you sure?", "Entry deleted", "Are you sure?", "Entry deleted"}, watcher.Messages.Select(Function(s) s.Trim()))
             End Using
             For Each objItem As MenuItem In {frmMain.MenuEditQtyTypes, frmMain.MenuEditBasedOn, frmMain.MenuEditLocation, frmMain.MenuEditPricing}
                 objItem.PerformClick()
@@ -90,6 +102,16 @@ Public Class ListWindowTests
 
             Dim iIndex As Integer
             Assert.Contains("Liberty Coins", New cVendor().OptionGetVendors(2, iIndex, 0).Cast(Of DataRowView).Select(Function(r) CStr(r("ItemName"))))
+
+            ' A search by part of the company name.
+            Dim objDT As DataTable
+            Dim objDS As DataSet
+            Dim vSearchFor As Object = Nothing
+            Dim arrErrors As New ArrayList
+            Dim objVendor As New cVendor
+            objVendor.CompanyName = "Liberty"
+            Assert.True(objVendor.SearchVendor(1, 1, 1, objDT, objDS, "", vSearchFor, arrErrors), ConvertErrorArrayToString(arrErrors))
+            Assert.Equal({"Liberty Coins"}, objDT.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("CompanyName"))))
         Finally
             CloseMainWindow(frmMain)
         End Try
@@ -117,6 +139,18 @@ Public Class ListWindowTests
                 frmEdit.txtLoginName.Text = "ann"
                 frmEdit.butSubmit.PerformClick()
                 Assert.True(New cUser().ValidateClientLogin("ann", "penny", strUserID, arrErrors))
+                ' Only the Users table signs a user in.
+                Assert.False(New cUser().ValidateClientLogin("Administrator", "CoinVault", strUserID, arrErrors))
+
+                ' A search by login name among the enabled users.
+                Dim objDT As DataTable
+                Dim objDS As DataSet
+                Dim vSearchFor As Object = Nothing
+                Dim objSearch As New cUser
+                objSearch.LoginName = "an"
+                objSearch.Enabled = True
+                Assert.True(objSearch.SearchUser(1, 1, 1, objDT, objDS, "", vSearchFor, arrErrors), ConvertErrorArrayToString(arrErrors))
+                Assert.Equal({"ann"}, objDT.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("LoginName"))))
 
                 frmEdit = OpenEdit(Of frmUserEdit)(frm, "LoginName", "ann")
                 frmEdit.chkEnabled.Checked = False

@@ -48,6 +48,12 @@ Public Class SearchTests
                 Assert.Equal({"Invalid Coin Year entered", "Coin Mint must be either P or S or D"}, watcher.Messages.Select(Function(s) s.Trim()))
                 Assert.Equal("No search criteria specified", frm.lblSearchFor.Text)
             End Using
+
+            ' A list of one category and one type holds that category's coins alone.
+            Dim objDT As DataTable
+            Dim objDS As DataSet
+            Assert.True(New cCoin().GetCoins(g_iGroupID, g_iAccountID, 1, objDT, objDS, "Coins", New ArrayList, 14, 1))
+            Assert.Equal({"1883-P", "1883-S"}, objDT.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("YearMint"))).OrderBy(Function(s) s))
         Finally
             CloseMainWindow(frmMain)
         End Try
