@@ -363,8 +363,9 @@ Public Class SqlEngine
     ''' dates written m/d/yyyy become ISO text, IsNull becomes ifnull, len length,
     ''' SCOPE_IDENTITY() and @@IDENTITY last_insert_rowid(), getdate() the local time,
     ''' CONVERT(type, x) a CAST (to n characters for char types), + beside a string operand
-    ''' concatenation, and in CREATE TABLE an int IDENTITY column the rowid key while text
-    ''' columns compare without case, as SQL Server's default collation does.
+    ''' concatenation, a bare True or False a column name, and in CREATE TABLE an int IDENTITY
+    ''' column the rowid key while text columns compare without case, as SQL Server's default
+    ''' collation does.
     ''' </summary>
     Public Shared Function Translate(ByVal strSql As String) As String
         Dim toks As List(Of String) = Tokenize(strSql)
@@ -394,6 +395,9 @@ Public Class SqlEngine
                 i = SkipTo(toks, SkipTo(toks, i, "("), ")")
             ElseIf lower = "@@identity" Then
                 sb.Append("last_insert_rowid()")
+            ElseIf lower = "true" OrElse lower = "false" Then
+                ' T-SQL has no boolean literals: SQL Server reads a bare True as a column name.
+                sb.Append("[" & tok & "]")
             ElseIf lower = "convert" AndAlso strNext = "(" Then
                 Dim iOpen As Integer = SkipTo(toks, i, "(")
                 Dim iClose As Integer = CloseIndex(toks, iOpen)

@@ -68,26 +68,27 @@ Public Class CoinTests
                 Click(frmCoin, "btnSubmit")
                 Assert.Equal({"1921-D", "1946-P"}, ListedCoins())
 
-                ' Stepping from the coin with a picture to one without empties the slot.
+                ' A picture added and not saved is an unsaved change that stepping asks about, and
+                ' it is not saved with the coin stepped to.
                 SelectRow("1921-D")
                 frmCoin = OpenCoin("butDetails")
-                Click(frmCoin, "butNext")
-                Assert.Equal("1946", Find(Of TextBox)(frmCoin, "txtYear").Text)
-                ' A changed picture is an unsaved change that stepping asks about, and it is not
-                ' saved with the coin stepped to.
                 Find(Of TabControl)(frmCoin, "TabImages").SelectedTab = Find(Of TabPage)(frmCoin, "tabImage1")
                 Click(frmCoin, "butImage1")
+                Click(frmCoin, "butNext")
+                Assert.Equal("1946", Find(Of TextBox)(frmCoin, "txtYear").Text)
+                Find(Of TextBox)(frmCoin, "txtMint").Text = "S"
+                Click(frmCoin, "btnSubmit")
+                Assert.Equal(iImages + 1, CInt(New cSQLAccess().RunSql("select count(*) as N from dbo.CoinImage", "T").Tables(0).Rows(0)("N")))
+
+                ' Stepping from the coin with a picture to one without empties the slot.
+                SelectRow("1946-S")
+                frmCoin = OpenCoin("butDetails")
                 Click(frmCoin, "butPrev")
                 Assert.Equal("1921", Find(Of TextBox)(frmCoin, "txtYear").Text)
                 Assert.Null(frmCoin.PictureBox1.Image)
                 Assert.Equal("", Find(Of Label)(frmCoin, "lblImageTitle1").Text)
-                Find(Of TextBox)(frmCoin, "txtMint").Text = "S"
-                Click(frmCoin, "btnSubmit")
-                Assert.Equal(iImages + 1, CInt(New cSQLAccess().RunSql("select count(*) as N from dbo.CoinImage", "T").Tables(0).Rows(0)("N")))
-                SelectRow("1921-S")
-                frmCoin = OpenCoin("butDetails")
                 Click(frmCoin, "butDelete")
-                Assert.Equal({"1946-P"}, ListedCoins())
+                Assert.Equal({"1946-S"}, ListedCoins())
 
                 Assert.Equal({"Entry added", "Entry added", "Entry updated", "Entry updated", "Your change(s) have NOT been saved. Do you still wish to exit this page without saving your change(s)?", "Entry updated", "Are you sure?", "Coin deleted"}, watcher.Messages.Select(Function(s) s.Trim()))
             End Using

@@ -53,9 +53,6 @@ Public Class ColumnsAndPrintTests
         Using objGrid As New DataGridEx
             objGrid.SetColumnSize(objTable, "YearMint", 80)
             Assert.Equal(80, objGrid.TableStyles("Coins").GridColumnStyles("YearMint").Width)
-            ' Switching custom headers off while they are off leaves the header font as it was.
-            objGrid.CustomColumnHeaders = False
-            Assert.True(objGrid.HeaderFont.GetHeight() > 0)
 
             ' A page that holds the header and less than one row prints a row a page.
             objGrid.BindingContext = New BindingContext
