@@ -128,16 +128,7 @@ Public Class CoinTests
     Public Sub YearsAndAmountsAreCheckedByTheirValue()
         InstalledDatabase.EnsureInstalled()
         Dim arrErrors As New ArrayList
-        Dim objCoin As New cCoin
-        objCoin.CoinYear = "99999999999"
-        objCoin.CoinMint = "S"
-        objCoin.CategoryID = 39
-        objCoin.ConditionID = 4
-        objCoin.ConditionBasisID = 1
-        objCoin.LocationID = 1
-        objCoin.QuantityType = 1
-        objCoin.Quantity = "1"
-        objCoin.TypeID = 1
+        Dim objCoin As cCoin = NewCoin("99999999999", "S", 39)
         Assert.False(objCoin.CoinUpdate(FormAction.Add, g_iGroupID, g_iAccountID, -1, arrErrors))
         Assert.Equal("Invalid Coin Year entered", ConvertErrorArrayToString(arrErrors).Trim())
 

@@ -79,6 +79,14 @@ Public Module Ui
     ''' </summary>
     Public Sub SaveCoin(ByVal strYear As String, ByVal strMint As String, ByVal iCategoryID As Integer)
         Dim arrErrors As New ArrayList
+        Dim objCoin As CoinVault.cCoin = NewCoin(strYear, strMint, iCategoryID)
+        Assert.True(objCoin.CoinUpdate(CoinVault.FormAction.Add, CoinVault.g_iGroupID, CoinVault.g_iAccountID, -1, arrErrors), CoinVault.ConvertErrorArrayToString(arrErrors))
+    End Sub
+
+    ''' <summary>
+    ''' A coin with the fields that the coin form requires.
+    ''' </summary>
+    Public Function NewCoin(ByVal strYear As String, ByVal strMint As String, ByVal iCategoryID As Integer) As CoinVault.cCoin
         Dim objCoin As New CoinVault.cCoin
         objCoin.CoinYear = strYear
         objCoin.CoinMint = strMint
@@ -89,7 +97,7 @@ Public Module Ui
         objCoin.QuantityType = 1
         objCoin.Quantity = "1"
         objCoin.TypeID = 1
-        Assert.True(objCoin.CoinUpdate(CoinVault.FormAction.Add, CoinVault.g_iGroupID, CoinVault.g_iAccountID, -1, arrErrors), CoinVault.ConvertErrorArrayToString(arrErrors))
-    End Sub
+        Return objCoin
+    End Function
 
 End Module
