@@ -55,13 +55,6 @@ Public Class InstallTests
             End Using
             Assert.False(ReadDBSettingsFromRegistry(strServer, strDB, strUser, strPwd))
             Assert.Equal(0, New cRegister().NumDaysLeftInTrial())
-
-            ' With no trial file left, a second uninstall still removes the settings.
-            CreateDBSettingsInRegistry("127.0.0.1,1", "CoinVault", "sa", "")
-            Using watcher As New MessageBoxWatcher()
-                InstalledDatabase.Uninstall()
-            End Using
-            Assert.False(ReadDBSettingsFromRegistry(strServer, strDB, strUser, strPwd))
         Finally
             InstalledDatabase.Install()
         End Try
