@@ -384,7 +384,7 @@ End Sub
 		With frmCondList
 			.Enabled = True
 			.MdiParent = g_frmSplit
-			.LookupCode = "COINCONDITION"
+			.LookupCode = LOOKUP_CODE_CONDITION
 			.WindowTitle = "Conditions"
 			.Show()
 			.Activate()
@@ -397,7 +397,7 @@ End Sub
 		With FormObj
 			.Enabled = True
 			.MdiParent = g_frmSplit
-			.LookupCode = "QTYTYPE"
+			.LookupCode = LOOKUP_CODE_QTYTYPE
 			.WindowTitle = "Quantity Types"
 			.Show()
 			.Activate()
@@ -410,7 +410,7 @@ End Sub
 		With FormObj
 			.Enabled = True
 			.MdiParent = g_frmSplit
-			.LookupCode = "BASEDON"
+			.LookupCode = LOOKUP_CODE_BASEDON
 			.WindowTitle = "Condition Basis"
 			.Show()
 			.Activate()
@@ -423,7 +423,7 @@ End Sub
 		With FormObj
 			.Enabled = True
 			.MdiParent = g_frmSplit
-			.LookupCode = "LOCATION"
+			.LookupCode = LOOKUP_CODE_LOCATION
 			.WindowTitle = "Location"
 			.Show()
 			.Activate()
@@ -436,7 +436,7 @@ End Sub
 		With FormObj
 			.Enabled = True
 			.MdiParent = g_frmSplit
-			.LookupCode = "PRICING"
+			.LookupCode = LOOKUP_CODE_PRICING
 			.WindowTitle = "Pricing"
 			.Show()
 			.Activate()
@@ -473,7 +473,7 @@ End Sub
 		With FormObj
 			.Enabled = True
 			.MdiParent = g_frmSplit
-			.FormMode = 2
+			.FormMode = FormListMode.List
 			.Show()
 			.Activate()
 		End With

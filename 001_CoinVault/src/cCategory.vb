@@ -105,7 +105,7 @@ Public Class cCategory
 			' ID -1 is the "nothing chosen" value. The same -1 is the default for the type and
 			' parent fields, and ValidateCategoryData rejects it.
 			drItem(0) = "-- Select Category --"
-			drItem(1) = -1
+			drItem(1) = CATEGORY_SELECT_ID
 			dt1.Rows.Add(drItem)
 
 			If bShowAll Then
@@ -113,7 +113,7 @@ Public Class cCategory
 				drItem(0) = "-- All Categories --"
 				' ID -2 stands for every category, including subcategories. It never matches a
 				' real CategoryID.
-				drItem(1) = -2
+				drItem(1) = CATEGORY_ALL_ID
 				dt1.Rows.Add(drItem)
 				iIndex += 1
 				iSelectedIndex = iIndex
@@ -124,7 +124,7 @@ Public Class cCategory
 				drItem(0) = "Root Category"
 				' ID 0 is the root. GetCategories shows '-- root category --' for any ParentID
 				' with no matching category row, which includes 0.
-				drItem(1) = 0
+				drItem(1) = CATEGORY_ROOT_ID
 				dt1.Rows.Add(drItem)
 				iIndex += 1
 				iSelectedIndex = iIndex
@@ -582,7 +582,7 @@ Public Class cCategory
 	' *************************************************************************************************
 	' Description:  Inserts a new Category or updates an existing Category
 	'
-	' Parameters:	iFormAction - 1 = insert, 2 = update
+	' Parameters:	iFormAction - FormAction.Add = insert, FormAction.Edit = update
 	'				iGroupID - Group of the Category
 	'				iCategoryID - ID to update upon, set to the new ID on insert
 	'				errorList - array list of errors
@@ -614,13 +614,13 @@ Public Class cCategory
 			ElseIf IsNumeric(iGroupID) = False Then
 				bValidates = False
 				errorList.add("Group ID must be a numeric value")
-			ElseIf iFormAction = 2 And IsDBNull(iCategoryID) Then
+			ElseIf iFormAction = FormAction.Edit And IsDBNull(iCategoryID) Then
 				bValidates = False
 				errorList.add("Category ID not specified")
-			ElseIf iFormAction = 2 And Len(iCategoryID) = 0 Then
+			ElseIf iFormAction = FormAction.Edit And Len(iCategoryID) = 0 Then
 				bValidates = False
 				errorList.add("Category ID not specified")
-			ElseIf iFormAction = 2 And IsNumeric(iCategoryID) = False Then
+			ElseIf iFormAction = FormAction.Edit And IsNumeric(iCategoryID) = False Then
 				bValidates = False
 				errorList.add("Category ID must be a numeric value")
 			End If
@@ -632,8 +632,8 @@ Public Class cCategory
 				' pass are copied into objDict, and the parameters below are read from objDict.
 				If ValidateCategoryData(iFormAction, objDict, errorList) Then
 
-					' Only 1 inserts. Every other iFormAction value takes the update path.
-					If iFormAction = 1 Then
+					' Only Add inserts. Every other iFormAction value takes the update path.
+					If iFormAction = FormAction.Add Then
 						sqlText = "insert into Category (GroupID,TypeID,ParentID,CategoryName,CategoryDesc) " & _
 								  "values (@GroupID,@TypeID,@ParentID,@CategoryName,@CategoryDesc); select SCOPE_IDENTITY()"
 					Else
@@ -645,7 +645,7 @@ Public Class cCategory
 					sqlConn = objAccess.ConnectAndOpen
 
 					sqlComm = New SqlClient.SqlCommand(sqlText, sqlConn)
-					If iFormAction = 1 Then
+					If iFormAction = FormAction.Add Then
 						' GroupID is bound only on insert. An update never changes a category's
 						' group.
 						objParam = New SqlClient.SqlParameter("@GroupID", SqlDbType.Int, 4)
@@ -674,7 +674,7 @@ Public Class cCategory
 
 					sqlComm.CommandText = sqlText
 					sqlComm.Connection = sqlConn
-					If iFormAction = 1 Then
+					If iFormAction = FormAction.Add Then
 						' SCOPE_IDENTITY() returns the identity created by this insert in this
 						' scope. It arrives as a decimal and is converted to Long, then handed
 						' back through the ByRef iCategoryID.
@@ -808,8 +808,8 @@ Public Class cCategory
 			End If
 
 			' Test the type ID
-			If .CheckID(m_iCategoryTypeID, Value, 0, 1, 10, True, iReturnValue) = False Then
-				If iReturnValue = 2 Then
+			If .CheckID(m_iCategoryTypeID, Value, 0, 1, IDENTITY_IDS_SIZE, True, iReturnValue) = False Then
+				If iReturnValue = ValidationErrCode.NotNumeric Then
 					errorList.add("Type ID must be numeric")
 					bValidates = False
 				Else
@@ -828,8 +828,8 @@ Public Class cCategory
 			End If
 
 			' Test the parent category ID
-			If .CheckID(m_iParentID, Value, 0, 1, 10, True, iReturnValue) = False Then
-				If iReturnValue = 2 Then
+			If .CheckID(m_iParentID, Value, 0, 1, IDENTITY_IDS_SIZE, True, iReturnValue) = False Then
+				If iReturnValue = ValidationErrCode.NotNumeric Then
 					errorList.add("Parent ID must be numeric")
 					bValidates = False
 				Else

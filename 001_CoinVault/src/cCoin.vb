@@ -42,13 +42,13 @@ Public Class cCoin
     Private m_strImageFilename2 As String = ""
     Private m_strImageFilename3 As String = ""
     ''' <summary>
-    ''' Each form mode is passed unchanged to CoinImageUpdate as its action, and only 1 inserts.
-    ''' With this default of 6, a save updates the slot's existing image row rather than creating
-    ''' one.
+    ''' Each form mode is passed unchanged to CoinImageUpdate as its action, and only Add inserts.
+    ''' With this default of DoNothing, a save updates the slot's existing image row rather than
+    ''' creating one.
     ''' </summary>
-    Private m_iImage1FormMode As Integer = 6
-    Private m_iImage2FormMode As Integer = 6
-    Private m_iImage3FormMode As Integer = 6
+    Private m_iImage1FormMode As Integer = FormAction.DoNothing
+    Private m_iImage2FormMode As Integer = FormAction.DoNothing
+    Private m_iImage3FormMode As Integer = FormAction.DoNothing
     Private m_strSearchDateFrom As String = ""
     Private m_strSearchDateTo As String = ""
     Private m_strSearchYear As String = ""
@@ -550,8 +550,8 @@ Public Class cCoin
 
                 If Len(iCategoryID) <> 0 Then
                     If IsNumeric(iCategoryID) Then
-                        ' -1 and -2 both mean no category filter.
-                        If Not iCategoryID = -1 And Not iCategoryID = -2 Then
+                        ' Select and All both mean no category filter.
+                        If Not iCategoryID = CATEGORY_SELECT_ID And Not iCategoryID = CATEGORY_ALL_ID Then
                             strWhere = " and C.CategoryID = " & CStr(iCategoryID)
                         End If
                     End If
@@ -883,13 +883,13 @@ Public Class cCoin
 
         'year (1700 - 3000)
         If Not objUtils.CheckNumeric(m_strCoinYear, vVal, 0, 1700, 3000, True, 0) Then
-            If nCompType = 3 Then
+            If nCompType = ValidationErrCode.NoValue Then
                 errorList.Add("Coin Year must be entered")
-            ElseIf nCompType = 2 Then
+            ElseIf nCompType = ValidationErrCode.NotNumeric Then
                 errorList.Add("Coin Year must be numeric")
-            ElseIf nCompType = 6 Then
+            ElseIf nCompType = ValidationErrCode.ValueTooLow Then
                 errorList.Add("Coin Year must be >= 1700")
-            ElseIf nCompType = 7 Then
+            ElseIf nCompType = ValidationErrCode.ValueTooHigh Then
                 errorList.Add("Coin Year must be <= 3000")
             Else
                 errorList.Add("Invalid Coin Year entered")
@@ -946,8 +946,8 @@ Public Class cCoin
         End If
 
         '--- category ID (1 - 10)
-        If Not objUtils.CheckID(m_iCategoryID, vVal, 0, 1, 10, True, nCompType) Then
-            If nCompType = 2 Then
+        If Not objUtils.CheckID(m_iCategoryID, vVal, 0, 1, IDENTITY_IDS_SIZE, True, nCompType) Then
+            If nCompType = ValidationErrCode.NotNumeric Then
                 errorList.Add("Category ID must be numeric")
                 bOk = False
             Else
@@ -956,11 +956,11 @@ Public Class cCoin
             End If
         Else
             iIntID = vVal
-            If Not iIntID = -1 Then
+            If Not iIntID = CATEGORY_SELECT_ID Then
                 ' 0 and -2 both mean all categories: nothing is added to the WHERE clause, but the
                 ' summary says so and the search counts as specified. -1 means the field was never
                 ' set and is skipped.
-                If iIntID = 0 Or iIntID = -2 Then
+                If iIntID = CATEGORY_ROOT_ID Or iIntID = CATEGORY_ALL_ID Then
                     strSearchFor = strSearchFor & "All Categories, "
                     bFoundSomething = True
                 Else
@@ -979,10 +979,10 @@ Public Class cCoin
 
 
         '--- condition ID (1 - 10)
-        If Not objUtils.CheckID(m_iConditionID, vVal, 0, 1, 10, True, nCompType) Then
-            If nCompType = 3 Then
+        If Not objUtils.CheckID(m_iConditionID, vVal, 0, 1, IDENTITY_IDS_SIZE, True, nCompType) Then
+            If nCompType = ValidationErrCode.NoValue Then
                 errorList.Add("A Condition must be selected")
-            ElseIf nCompType = 2 Then
+            ElseIf nCompType = ValidationErrCode.NotNumeric Then
                 errorList.Add("Condition ID must be numeric")
             Else
                 errorList.Add("Invalid Condition ID selected")
@@ -994,7 +994,7 @@ Public Class cCoin
                 If Not vVal = 0 Then
                     strWhere = strWhere & " and C.ConditionID = " & vVal & ""
                     Dim objLookup As New cLookup
-                    If objLookup.GetLookupName("COINCONDITION", vVal, vComp, errorList) Then
+                    If objLookup.GetLookupName(LOOKUP_CODE_CONDITION, vVal, vComp, errorList) Then
                         strSearchFor = strSearchFor & "Condition = " & vComp & ", "
                     Else
                         strSearchFor = strSearchFor & "Condition ID = " & m_iConditionID & ", "
@@ -1006,10 +1006,10 @@ Public Class cCoin
         End If
 
         '--- location ID (1 - 10)
-        If Not objUtils.CheckID(m_iLocationID, vVal, 0, 1, 10, True, nCompType) Then
-            If nCompType = 3 Then
+        If Not objUtils.CheckID(m_iLocationID, vVal, 0, 1, IDENTITY_IDS_SIZE, True, nCompType) Then
+            If nCompType = ValidationErrCode.NoValue Then
                 errorList.Add("A Location must be selected")
-            ElseIf nCompType = 2 Then
+            ElseIf nCompType = ValidationErrCode.NotNumeric Then
                 errorList.Add("Location ID must be numeric")
             Else
                 errorList.Add("Invalid Location ID selected")
@@ -1020,7 +1020,7 @@ Public Class cCoin
                 If Not vVal = 0 Then
                     strWhere = strWhere & " and C.LocationID = " & vVal & ""
                     Dim objLookup As New cLookup
-                    If objLookup.GetLookupName("LOCATION", vVal, vComp, errorList) Then
+                    If objLookup.GetLookupName(LOOKUP_CODE_LOCATION, vVal, vComp, errorList) Then
                         strSearchFor = strSearchFor & "Location = " & vComp & ", "
                     Else
                         strSearchFor = strSearchFor & "Location ID = " & m_iLocationID & ", "
@@ -1033,8 +1033,8 @@ Public Class cCoin
         End If
 
         '--- purchase price (1 - 9999999)
-        If Not objUtils.RequestMoneyAsNumber(m_strPurchasePrice, vVal, "", 0, 9999999, True, 0) Then
-            errorList.Add("Purchase Price must be between 1 and " & 9999999 & " digits")
+        If Not objUtils.RequestMoneyAsNumber(m_strPurchasePrice, vVal, "", 0, TOTAL_AMOUNT_SIZE, True, 0) Then
+            errorList.Add("Purchase Price must be between 1 and " & TOTAL_AMOUNT_SIZE & " digits")
             bOk = False
         Else
             If Not vVal = "" Then
@@ -1047,8 +1047,8 @@ Public Class cCoin
         End If
 
         '--- value (1 - 9999999)
-        If Not objUtils.RequestMoneyAsNumber(m_strCurrentValue, vVal, "", 0, 9999999, True, 0) Then
-            errorList.Add("Current Value must be between 1 and " & 9999999 & " digits")
+        If Not objUtils.RequestMoneyAsNumber(m_strCurrentValue, vVal, "", 0, TOTAL_AMOUNT_SIZE, True, 0) Then
+            errorList.Add("Current Value must be between 1 and " & TOTAL_AMOUNT_SIZE & " digits")
             bOk = False
         Else
             If Not vVal = "" Then
@@ -1072,13 +1072,13 @@ Public Class cCoin
 
         '--- Quantity (0 - 1000)
         If Not objUtils.CheckNumeric(m_strQuantity, vVal, "", 0, 1000, True, 0) Then
-            If nCompType = 3 Then
+            If nCompType = ValidationErrCode.NoValue Then
                 errorList.Add("Quantity must be entered")
-            ElseIf nCompType = 2 Then
+            ElseIf nCompType = ValidationErrCode.NotNumeric Then
                 errorList.Add("Quantity must be numeric")
-            ElseIf nCompType = 6 Then
+            ElseIf nCompType = ValidationErrCode.ValueTooLow Then
                 errorList.Add("Quantity must be >= 0")
-            ElseIf nCompType = 7 Then
+            ElseIf nCompType = ValidationErrCode.ValueTooHigh Then
                 errorList.Add("Quantity must be <= 1000")
             Else
                 errorList.Add("Invalid Quantity entered")
@@ -1103,10 +1103,10 @@ Public Class cCoin
         End If
 
         '--- Quantity Type ID (1 - 10)
-        If Not objUtils.CheckID(m_iQtyType, vVal, 0, 1, 10, True, nCompType) Then
-            If nCompType = 3 Then
+        If Not objUtils.CheckID(m_iQtyType, vVal, 0, 1, IDENTITY_IDS_SIZE, True, nCompType) Then
+            If nCompType = ValidationErrCode.NoValue Then
                 errorList.Add("A Quantity Type must be selected")
-            ElseIf nCompType = 2 Then
+            ElseIf nCompType = ValidationErrCode.NotNumeric Then
                 errorList.Add("Quantity Type must be numeric")
             Else
                 errorList.Add("Invalid Quantity Type selected")
@@ -1118,7 +1118,7 @@ Public Class cCoin
             If Not (vVal = "-2" Or vVal = "-1") Then
                 strWhere = strWhere & " and C.QtyType = " & vVal & ""
                 Dim objLookup As New cLookup
-                If objLookup.GetLookupName("QTYTYPE", vVal, vComp, errorList) Then
+                If objLookup.GetLookupName(LOOKUP_CODE_QTYTYPE, vVal, vComp, errorList) Then
                     strSearchFor = strSearchFor & "Quantity Type = " & vComp & ", "
                 Else
                     strSearchFor = strSearchFor & "Quantity Type ID = " & m_iQtyType & ", "
@@ -1129,10 +1129,10 @@ Public Class cCoin
         End If
 
         '--- Condition Basis ID (1 - 10)
-        If Not objUtils.CheckID(m_iConditionBasisID, vVal, 0, 1, 10, True, nCompType) Then
-            If nCompType = 3 Then
+        If Not objUtils.CheckID(m_iConditionBasisID, vVal, 0, 1, IDENTITY_IDS_SIZE, True, nCompType) Then
+            If nCompType = ValidationErrCode.NoValue Then
                 errorList.Add("A Condition Basis must be selected")
-            ElseIf nCompType = 2 Then
+            ElseIf nCompType = ValidationErrCode.NotNumeric Then
                 errorList.Add("Condition Basis must be numeric")
             Else
                 errorList.Add("Invalid Condition Basis selected")
@@ -1143,7 +1143,7 @@ Public Class cCoin
             If Not (vVal = "-2" Or vVal = "-1") Then
                 strWhere = strWhere & " and C.ConditionBasisID = " & vVal & ""
                 Dim objLookup As New cLookup
-                If objLookup.GetLookupName("BASEDON", vVal, vComp, errorList) Then
+                If objLookup.GetLookupName(LOOKUP_CODE_BASEDON, vVal, vComp, errorList) Then
                     strSearchFor = strSearchFor & "Condition Basis = " & vComp & ", "
                 Else
                     strSearchFor = strSearchFor & "Condition Basis ID = " & m_iConditionBasisID & ", "
@@ -1183,10 +1183,10 @@ Public Class cCoin
         End If
 
         '--- Purchased Unit ID (1 - 10)
-        If Not objUtils.CheckID(m_iPurchUnitID, vVal, 0, 1, 10, True, nCompType) Then
-            If nCompType = 3 Then
+        If Not objUtils.CheckID(m_iPurchUnitID, vVal, 0, 1, IDENTITY_IDS_SIZE, True, nCompType) Then
+            If nCompType = ValidationErrCode.NoValue Then
                 errorList.Add("A Purchase Unit must be selected")
-            ElseIf nCompType = 2 Then
+            ElseIf nCompType = ValidationErrCode.NotNumeric Then
                 errorList.Add("Purchase Unit ID must be numeric")
             Else
                 errorList.Add("Invalid Purchase Unit ID selected")
@@ -1197,7 +1197,7 @@ Public Class cCoin
                 If Not vVal = 0 Then
                     strWhere = strWhere & " and C.PurchUnitID = " & vVal & ""
                     Dim objLookup As New cLookup
-                    If objLookup.GetLookupName("PRICING", vVal, vComp, errorList) Then
+                    If objLookup.GetLookupName(LOOKUP_CODE_PRICING, vVal, vComp, errorList) Then
                         strSearchFor = strSearchFor & "Purchase Unit = " & vComp & ", "
                     Else
                         strSearchFor = strSearchFor & "Purchase Unit ID = " & m_iPurchUnitID & ", "
@@ -1209,10 +1209,10 @@ Public Class cCoin
         End If
 
         '--- Current Value Unit ID (1 - 10)
-        If Not objUtils.CheckID(m_iCurrentUnitID, vVal, 0, 1, 10, True, nCompType) Then
-            If nCompType = 3 Then
+        If Not objUtils.CheckID(m_iCurrentUnitID, vVal, 0, 1, IDENTITY_IDS_SIZE, True, nCompType) Then
+            If nCompType = ValidationErrCode.NoValue Then
                 errorList.Add("A Current Value Unit must be selected")
-            ElseIf nCompType = 2 Then
+            ElseIf nCompType = ValidationErrCode.NotNumeric Then
                 errorList.Add("Current Value Unit ID must be numeric")
             Else
                 errorList.Add("Invalid Current Value Unit ID selected")
@@ -1223,7 +1223,7 @@ Public Class cCoin
                 If Not vVal = 0 Then
                     strWhere = strWhere & " and C.CurrentUnitID = " & vVal & ""
                     Dim objLookup As New cLookup
-                    If objLookup.GetLookupName("PRICING", vVal, vComp, errorList) Then
+                    If objLookup.GetLookupName(LOOKUP_CODE_PRICING, vVal, vComp, errorList) Then
                         strSearchFor = strSearchFor & "Current Value Unit = " & vComp & ", "
                     Else
                         strSearchFor = strSearchFor & "Current Value Unit ID = " & m_iCurrentUnitID & ", "
@@ -1235,10 +1235,10 @@ Public Class cCoin
         End If
 
         '--- Purchased Vendor ID (1 - 10)
-        If Not objUtils.CheckID(m_iPurchVendorID, vVal, 0, 1, 10, True, nCompType) Then
-            If nCompType = 3 Then
+        If Not objUtils.CheckID(m_iPurchVendorID, vVal, 0, 1, IDENTITY_IDS_SIZE, True, nCompType) Then
+            If nCompType = ValidationErrCode.NoValue Then
                 errorList.Add("A Purchase Vendor must be selected")
-            ElseIf nCompType = 2 Then
+            ElseIf nCompType = ValidationErrCode.NotNumeric Then
                 errorList.Add("Purchase Vendor ID must be numeric")
             Else
                 errorList.Add("Invalid Purchase Vendor ID selected")
@@ -1249,7 +1249,7 @@ Public Class cCoin
                 If Not vVal = 0 Then
                     strWhere = strWhere & " and C.PurchVendorID = " & vVal & ""
                     Dim objLookup As New cLookup
-                    If objLookup.GetLookupName("VENDOR", vVal, vComp, errorList) Then
+                    If objLookup.GetLookupName(LOOKUP_CODE_VENDOR, vVal, vComp, errorList) Then
                         strSearchFor = strSearchFor & "Purchase Vendor = " & vComp & ", "
                     Else
                         strSearchFor = strSearchFor & "Purchase Vendor ID = " & m_iPurchVendorID & ", "
@@ -1352,10 +1352,10 @@ Public Class cCoin
             ElseIf Not IsNumeric(iAccountID) Then
                 bEverythingOk = False
                 errorList.Add("Account ID must be a numeric value")
-            ElseIf iFormAction = 2 And Len(iCoinID) = 0 Then
+            ElseIf iFormAction = FormAction.Edit And Len(iCoinID) = 0 Then
                 bEverythingOk = False
                 errorList.Add("Coin ID not specified")
-            ElseIf iFormAction = 2 And Not IsNumeric(iCoinID) Then
+            ElseIf iFormAction = FormAction.Edit And Not IsNumeric(iCoinID) Then
                 bEverythingOk = False
                 errorList.Add("Coin ID must be a numeric value")
             End If
@@ -1366,7 +1366,7 @@ Public Class cCoin
                 '-----------------------------------------------
                 If ValidateCoinData(iFormAction, dnCoins, errorList) Then
 
-                    If iFormAction = 1 Then
+                    If iFormAction = FormAction.Add Then
                         ' The insert ends with "select SCOPE_IDENTITY()", so ExecuteScalar below
                         ' returns the identity made by this statement in this scope, not one made
                         ' by a trigger. That value becomes the caller's new coin ID.
@@ -1389,7 +1389,7 @@ Public Class cCoin
 
                     ' GroupID, AccountID and DateCreated are bound only for an insert. An update
                     ' leaves them as stored and refreshes only DateUpdated.
-                    If iFormAction = 1 Then
+                    If iFormAction = FormAction.Add Then
                         objParam = New SqlClient.SqlParameter("@GroupID", SqlDbType.Int, 4)
                         dbCommand.Parameters.Add(objParam)
                         dbCommand.Parameters("@GroupID").Value = iGroupID
@@ -1498,7 +1498,7 @@ Public Class cCoin
                     dbCommand.CommandText = sqlText
                     dbCommand.Connection = dbConnect
 
-                    If iFormAction = 1 Then
+                    If iFormAction = FormAction.Add Then
                         Dim newID As Long
                         ' SCOPE_IDENTITY comes back as a numeric value; VB converts it to Long
                         ' here. It goes back through the ByRef iCoinID, so the image saves below
@@ -1518,9 +1518,9 @@ Public Class cCoin
                     ' save opens its own. A failed image save only adds to errorList: the coin
                     ' save is not undone and bOk still becomes True.
                     If Len(dnCoins("ImageFilename1")) > 0 Then
-                        ' The slot's form mode decides insert or update. 1 inserts a CoinImage
-                        ' row; any other value, including the default 6, updates the row already
-                        ' stored for this coin and slot.
+                        ' The slot's form mode decides insert or update. Add inserts a CoinImage
+                        ' row; any other value, including the default DoNothing, updates the row
+                        ' already stored for this coin and slot.
                         If Not CoinImageUpdate(m_iImage1FormMode, iCoinID, 1, dnCoins("ImageFilename1"), dnCoins("ImageDesc1"), iImageOK, errorList) Then
                             'just let it throw last error
                         End If
@@ -1607,10 +1607,10 @@ Public Class cCoin
             ElseIf Len(Trim(strDesc)) = 0 Then
                 bEverythingOk = False
                 errorList.Add("Image Title not specified")
-            ElseIf iFormAction = 2 And Len(iCoinID) = 0 Then
+            ElseIf iFormAction = FormAction.Edit And Len(iCoinID) = 0 Then
                 bEverythingOk = False
                 errorList.Add("Coin ID not specified")
-            ElseIf iFormAction = 2 And Not IsNumeric(iCoinID) Then
+            ElseIf iFormAction = FormAction.Edit And Not IsNumeric(iCoinID) Then
                 bEverythingOk = False
                 errorList.Add("Coin ID must be a numeric value")
             End If
@@ -1634,7 +1634,7 @@ Public Class cCoin
                 fFileStream.Close()
                 fFileStream = Nothing
 
-                If iFormAction = 1 Then
+                If iFormAction = FormAction.Add Then
                     sqlText = "insert into CoinImage " & _
                     "(CoinID,Slot,FileName,Description,FileImage,ImageSize,DateCreated,DateUpdated) " & _
                     "values (@CoinID,@Slot,@FileName,@Description,@FileImage,@ImageSize,@DateCreated,@DateUpdated); select SCOPE_IDENTITY()"
@@ -1651,7 +1651,7 @@ Public Class cCoin
                 dbConnect = dbAccess.ConnectAndOpen
                 dbCommand = New SqlClient.SqlCommand(sqlText, dbConnect)
 
-                If iFormAction = 1 Then
+                If iFormAction = FormAction.Add Then
                     objParam = New SqlClient.SqlParameter("@CoinID", SqlDbType.Int, 4)
                     dbCommand.Parameters.Add(objParam)
                     dbCommand.Parameters("@CoinID").Value = iCoinID
@@ -1695,7 +1695,7 @@ Public Class cCoin
 
                 ' iCoinImageID is set only on insert; an update leaves the caller's value as it
                 ' was.
-                If iFormAction = 1 Then
+                If iFormAction = FormAction.Add Then
                     Dim newID As Long
                     newID = dbCommand.ExecuteScalar()
                     iCoinImageID = newID
@@ -1823,13 +1823,13 @@ Public Class cCoin
 
         '--- year (1700 - 3000)
         If Not objUtils.CheckNumeric(m_strCoinYear, vVal, 0, 1700, 3000, False, 0) Then
-            If nCompType = 3 Then
+            If nCompType = ValidationErrCode.NoValue Then
                 errorList.Add("Coin Year must be entered")
-            ElseIf nCompType = 2 Then
+            ElseIf nCompType = ValidationErrCode.NotNumeric Then
                 errorList.Add("Coin Year must be numeric")
-            ElseIf nCompType = 6 Then
+            ElseIf nCompType = ValidationErrCode.ValueTooLow Then
                 errorList.Add("Coin Year must be >= 1700")
-            ElseIf nCompType = 7 Then
+            ElseIf nCompType = ValidationErrCode.ValueTooHigh Then
                 errorList.Add("Coin Year must be <= 3000")
             Else
                 errorList.Add("Invalid Coin Year entered")
@@ -1874,10 +1874,10 @@ Public Class cCoin
         End If
 
         '--- category ID (1 - 10)
-        If Not objUtils.CheckID(m_iCategoryID, vVal, 0, 1, 10, False, nCompType) Then
-            If nCompType = 3 Then
+        If Not objUtils.CheckID(m_iCategoryID, vVal, 0, 1, IDENTITY_IDS_SIZE, False, nCompType) Then
+            If nCompType = ValidationErrCode.NoValue Then
                 errorList.Add("A category must be selected")
-            ElseIf nCompType = 2 Then
+            ElseIf nCompType = ValidationErrCode.NotNumeric Then
                 errorList.Add("Category ID must be numeric")
             Else
                 errorList.Add("Invalid Category ID selected")
@@ -1891,10 +1891,10 @@ Public Class cCoin
         End If
 
         '--- condition ID (1 - 10)
-        If Not objUtils.CheckID(m_iConditionID, vVal, 0, 1, 10, False, nCompType) Then
-            If nCompType = 3 Then
+        If Not objUtils.CheckID(m_iConditionID, vVal, 0, 1, IDENTITY_IDS_SIZE, False, nCompType) Then
+            If nCompType = ValidationErrCode.NoValue Then
                 errorList.Add("A Condition must be selected")
-            ElseIf nCompType = 2 Then
+            ElseIf nCompType = ValidationErrCode.NotNumeric Then
                 errorList.Add("Condition ID must be numeric")
             Else
                 errorList.Add("Invalid Condition ID selected")
@@ -1908,10 +1908,10 @@ Public Class cCoin
         End If
 
         '--- condition Basis ID (1 - 10)
-        If Not objUtils.CheckID(m_iConditionBasisID, vVal, 0, 1, 10, False, nCompType) Then
-            If nCompType = 3 Then
+        If Not objUtils.CheckID(m_iConditionBasisID, vVal, 0, 1, IDENTITY_IDS_SIZE, False, nCompType) Then
+            If nCompType = ValidationErrCode.NoValue Then
                 errorList.Add("A Condition Basis must be selected")
-            ElseIf nCompType = 2 Then
+            ElseIf nCompType = ValidationErrCode.NotNumeric Then
                 errorList.Add("Condition Basis ID must be numeric")
             Else
                 errorList.Add("Invalid Condition ID selected")
@@ -1925,10 +1925,10 @@ Public Class cCoin
         End If
 
         '--- Location ID (1 - 10)
-        If Not objUtils.CheckID(m_iLocationID, vVal, 0, 1, 10, False, nCompType) Then
-            If nCompType = 3 Then
+        If Not objUtils.CheckID(m_iLocationID, vVal, 0, 1, IDENTITY_IDS_SIZE, False, nCompType) Then
+            If nCompType = ValidationErrCode.NoValue Then
                 errorList.Add("A Location must be selected")
-            ElseIf nCompType = 2 Then
+            ElseIf nCompType = ValidationErrCode.NotNumeric Then
                 errorList.Add("Location ID must be numeric")
             Else
                 errorList.Add("Invalid Location ID selected")
@@ -1942,10 +1942,10 @@ Public Class cCoin
         End If
 
         '--- type ID (1 - 10)
-        If Not objUtils.CheckID(m_iTypeID, vVal, 0, 1, 10, False, nCompType) Then
-            If nCompType = 3 Then
+        If Not objUtils.CheckID(m_iTypeID, vVal, 0, 1, IDENTITY_IDS_SIZE, False, nCompType) Then
+            If nCompType = ValidationErrCode.NoValue Then
                 errorList.Add("A Type must be selected")
-            ElseIf nCompType = 2 Then
+            ElseIf nCompType = ValidationErrCode.NotNumeric Then
                 errorList.Add("Type ID must be numeric")
             Else
                 errorList.Add("Invalid Type ID selected")
@@ -1959,16 +1959,16 @@ Public Class cCoin
         End If
 
         '--- purchase price (1 - 9999999)
-        If Not objUtils.RequestMoneyAsNumber(m_strPurchasePrice, vVal, 0, 0, 9999999, True, 0) Then
-            errorList.Add("Purchase Price must be between 1 and " & 9999999 & " digits")
+        If Not objUtils.RequestMoneyAsNumber(m_strPurchasePrice, vVal, 0, 0, TOTAL_AMOUNT_SIZE, True, 0) Then
+            errorList.Add("Purchase Price must be between 1 and " & TOTAL_AMOUNT_SIZE & " digits")
             bOK = False
         Else
             objDict("PurchasePrice") = vVal
         End If
 
         '--- current value (1 - 9999999)
-        If Not objUtils.RequestMoneyAsNumber(m_strCurrentValue, vVal, 0, 0, 9999999, True, 0) Then
-            errorList.Add("Current Value must be between 1 and " & 9999999 & " digits")
+        If Not objUtils.RequestMoneyAsNumber(m_strCurrentValue, vVal, 0, 0, TOTAL_AMOUNT_SIZE, True, 0) Then
+            errorList.Add("Current Value must be between 1 and " & TOTAL_AMOUNT_SIZE & " digits")
             bOK = False
         Else
             objDict("CurrentValue") = vVal
@@ -1984,13 +1984,13 @@ Public Class cCoin
 
         '--- Quantity (0 - 1000)
         If Not objUtils.CheckNumeric(m_strQuantity, vVal, 0, 0, 1000, False, 0) Then
-            If nCompType = 3 Then
+            If nCompType = ValidationErrCode.NoValue Then
                 errorList.Add("Quantity must be entered")
-            ElseIf nCompType = 2 Then
+            ElseIf nCompType = ValidationErrCode.NotNumeric Then
                 errorList.Add("Quantity must be numeric")
-            ElseIf nCompType = 6 Then
+            ElseIf nCompType = ValidationErrCode.ValueTooLow Then
                 errorList.Add("Quantity must be >= 0")
-            ElseIf nCompType = 7 Then
+            ElseIf nCompType = ValidationErrCode.ValueTooHigh Then
                 errorList.Add("Quantity must be <= 1000")
             Else
                 errorList.Add("Invalid Quantity entered")
@@ -2001,10 +2001,10 @@ Public Class cCoin
         End If
 
         '--- Quantity Type ID (1 - 10)
-        If Not objUtils.CheckID(m_iQtyType, vVal, 0, 1, 10, False, nCompType) Then
-            If nCompType = 3 Then
+        If Not objUtils.CheckID(m_iQtyType, vVal, 0, 1, IDENTITY_IDS_SIZE, False, nCompType) Then
+            If nCompType = ValidationErrCode.NoValue Then
                 errorList.Add("A Quantity Type must be selected")
-            ElseIf nCompType = 2 Then
+            ElseIf nCompType = ValidationErrCode.NotNumeric Then
                 errorList.Add("Quantity Type must be numeric")
             Else
                 errorList.Add("Invalid Quantity Type selected")
@@ -2078,10 +2078,10 @@ Public Class cCoin
         objDict("ForSale") = m_bForSale
 
         '--- Purchased Unit ID (1 - 10) ... if blank, will default to "-1"
-        If Not objUtils.CheckID(m_iPurchUnitID, vVal, 0, 1, 10, True, nCompType) Then
-            If nCompType = 3 Then
+        If Not objUtils.CheckID(m_iPurchUnitID, vVal, 0, 1, IDENTITY_IDS_SIZE, True, nCompType) Then
+            If nCompType = ValidationErrCode.NoValue Then
                 errorList.Add("A Purchase Unit must be selected")
-            ElseIf nCompType = 2 Then
+            ElseIf nCompType = ValidationErrCode.NotNumeric Then
                 errorList.Add("Purchase Unit ID must be numeric")
             Else
                 errorList.Add("Invalid Purchase Unit ID selected")
@@ -2092,10 +2092,10 @@ Public Class cCoin
         End If
 
         '--- Current Value Unit ID (1 - 10) ... if blank, will default to "-1"
-        If Not objUtils.CheckID(m_iCurrentUnitID, vVal, 0, 1, 10, True, nCompType) Then
-            If nCompType = 3 Then
+        If Not objUtils.CheckID(m_iCurrentUnitID, vVal, 0, 1, IDENTITY_IDS_SIZE, True, nCompType) Then
+            If nCompType = ValidationErrCode.NoValue Then
                 errorList.Add("A Current Value Unit must be selected")
-            ElseIf nCompType = 2 Then
+            ElseIf nCompType = ValidationErrCode.NotNumeric Then
                 errorList.Add("Current Value Unit ID must be numeric")
             Else
                 errorList.Add("Invalid Current Value Unit ID selected")
@@ -2106,10 +2106,10 @@ Public Class cCoin
         End If
 
         '--- Purchased Vendor ID (1 - 10) ... if blank, will default to "-1"
-        If Not objUtils.CheckID(m_iPurchVendorID, vVal, 0, 1, 10, True, nCompType) Then
-            If nCompType = 3 Then
+        If Not objUtils.CheckID(m_iPurchVendorID, vVal, 0, 1, IDENTITY_IDS_SIZE, True, nCompType) Then
+            If nCompType = ValidationErrCode.NoValue Then
                 errorList.Add("A Purchase Vendor must be selected")
-            ElseIf nCompType = 2 Then
+            ElseIf nCompType = ValidationErrCode.NotNumeric Then
                 errorList.Add("Purchase Vendor ID must be numeric")
             Else
                 errorList.Add("Invalid Purchase Vendor ID selected")

@@ -308,13 +308,13 @@ Public Class cLink
 
 			If Not IsReference(errorList) Then
 				bValid = False
-			ElseIf (iFormAction = 2) And (IsDBNull(iLinkID)) Then
+			ElseIf (iFormAction = FormAction.Edit) And (IsDBNull(iLinkID)) Then
 				bValid = False
 				errorList.Add("Link ID not specified")
-			ElseIf (iFormAction = 2) And (Len(iLinkID) = 0) Then
+			ElseIf (iFormAction = FormAction.Edit) And (Len(iLinkID) = 0) Then
 				bValid = False
 				errorList.Add("Link ID not specified")
-			ElseIf (iFormAction = 2) And (Not IsNumeric(iLinkID)) Then
+			ElseIf (iFormAction = FormAction.Edit) And (Not IsNumeric(iLinkID)) Then
 				bValid = False
 				errorList.Add("Link ID must be a numeric value")
 			End If
@@ -330,7 +330,7 @@ Public Class cLink
 				' written to the table.
 				valCheck = ValidateLinkData(iFormAction, objDict, errorList)
 				If (CBool(valCheck)) Then
-					If (iFormAction = 1) Then
+					If (iFormAction = FormAction.Add) Then
 						' The batch ends with SCOPE_IDENTITY() so that ExecuteScalar returns the
 						' new row's ID from this insert.
 						strSql = "insert into Links (LinkName,LinkURL,DateCreated) values (@LinkName,@LinkURL,@DateCreated); select SCOPE_IDENTITY()"
@@ -345,7 +345,7 @@ Public Class cLink
 					'create insert command based on data connector
 					cmd = New SqlCommand(strSql, cn)
 
-					If (iFormAction = 1) Then
+					If (iFormAction = FormAction.Add) Then
 						' The creation date is set only on insert, so an update leaves it
 						' unchanged. Now() is local time.
 						objParam = New SqlParameter("@DateCreated", SqlDbType.DateTime, 8)
@@ -364,7 +364,7 @@ Public Class cLink
 					cmd.Parameters.Add(objParam)
 					cmd.Parameters("@LinkURL").Value = objDict("LinkURL")
 
-					If (iFormAction <> 1) Then
+					If (iFormAction <> FormAction.Add) Then
 						objParam = New SqlParameter("@LinkID", SqlDbType.Int, 4)
 						cmd.Parameters.Add(objParam)
 						cmd.Parameters("@LinkID").Value = iLinkID
@@ -373,7 +373,7 @@ Public Class cLink
 					'setup command object & add record
 					cmd.CommandText = strSql
 					cmd.Connection = cn
-					If (iFormAction = 1) Then
+					If (iFormAction = FormAction.Add) Then
 						' SCOPE_IDENTITY() comes back as a decimal, so it is converted before
 						' being handed back to the caller through the ByRef iLinkID.
 						iLinkID = CLng(cmd.ExecuteScalar())

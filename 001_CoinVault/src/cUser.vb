@@ -174,7 +174,7 @@ ExitProc:
             If iSortID < 0 Then strSort = " desc"
             iSort = Math.Abs(iSortID)
 
-            If iSort = 1 Then strFinal = " order by Userid"
+            If iSort = UserSortIDs.ByUserID Then strFinal = " order by Userid"
 
             strFinal = strFinal & strSort
 
@@ -331,7 +331,7 @@ ExitProc:
                 If iSortID < 0 Then strSort = " desc"
                 iSort = Math.Abs(iSortID)
 
-                If iSort = 1 Then strFinal = " order by Userid"
+                If iSort = UserSortIDs.ByUserID Then strFinal = " order by Userid"
 
                 strFinal = strFinal & strSort
 
@@ -399,7 +399,7 @@ ExitProc:
             bAddedWhereData = True
         End If
 
-        If Not objCheck.CheckString(m_strLoginName, strOut, "", 1, 20, True, 0) Then
+        If Not objCheck.CheckString(m_strLoginName, strOut, "", 1, LOGIN_NAME_SIZE, True, 0) Then
             errorList.Add("Login name must be between 1 and 20 characters")
             bValidData = False
         Else
@@ -408,7 +408,7 @@ ExitProc:
             bAddedWhereData = True
         End If
 
-        If Not objCheck.CheckString(m_strPassword, strOut, "", 1, 20, True, 0) Then
+        If Not objCheck.CheckString(m_strPassword, strOut, "", 1, PASSWORD_SIZE, True, 0) Then
             errorList.Add("Password must be between 1 and 20 characters")
             bValidData = False
         Else
@@ -465,11 +465,11 @@ ExitProc:
 
             If Not IsReference(errorList) Then
                 GoTo ExitProc
-            ElseIf iFormAction = 2 And Len(iUserID) = 0 Then
+            ElseIf iFormAction = FormAction.Edit And Len(iUserID) = 0 Then
                 UserUpdate = False
                 errorList.Add("User ID not specified")
                 GoTo ExitProc
-            ElseIf iFormAction = 2 And Not IsNumeric(iUserID) Then
+            ElseIf iFormAction = FormAction.Edit And Not IsNumeric(iUserID) Then
                 UserUpdate = False
                 errorList.Add("User ID must be a numeric value")
                 GoTo ExitProc
@@ -480,7 +480,7 @@ ExitProc:
                 GoTo ExitProc
             End If
 
-            If iFormAction = 1 Then
+            If iFormAction = FormAction.Add Then
                 ' Add
                 strSQL = _
                       "insert into Users (FirstName,LastName,LoginName,Password,Enabled,DateCreated,DateUpdated)" _
@@ -501,7 +501,7 @@ ExitProc:
             conn = oData.ConnectAndOpen
             cmd = New System.Data.SqlClient.SqlCommand(strSQL, conn)
 
-            If iFormAction = 1 Then
+            If iFormAction = FormAction.Add Then
                 ' Add
                 sqlParam = New System.Data.SqlClient.SqlParameter( _
                         "@DateCreated", System.Data.SqlDbType.DateTime, 8)
@@ -556,7 +556,7 @@ ExitProc:
             cmd.CommandText = strSQL
             cmd.Connection = conn
 
-            If iFormAction = 1 Then
+            If iFormAction = FormAction.Add Then
                 iNewKey = CType(cmd.ExecuteScalar, Long)
                 iUserID = iNewKey
             Else
@@ -700,7 +700,7 @@ ExitProc:
         End If
 
         If Not objCheck.CheckString( _
-                    m_strLoginName, strData, "", 1, 20, False, 0) Then
+                    m_strLoginName, strData, "", 1, LOGIN_NAME_SIZE, False, 0) Then
             errorList.Add("Login name must be between 1 and 20 characters")
             bValidData = False
         Else
@@ -708,7 +708,7 @@ ExitProc:
         End If
 
         If Not objCheck.CheckString( _
-                    m_strPassword, strData, "", 1, 20, False, 0) Then
+                    m_strPassword, strData, "", 1, PASSWORD_SIZE, False, 0) Then
             errorList.Add("Password must be between 1 and 20 characters")
             bValidData = False
         Else

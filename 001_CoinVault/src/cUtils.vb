@@ -236,7 +236,7 @@ Public Class cUtils
         Else
             If Len(strValue) = 0 Then
                 strOut = strNoData
-                iErrCode = 3
+                iErrCode = ValidationErrCode.NoValue
                 bReturn = False
                 bGoOn = False
             End If
@@ -246,25 +246,25 @@ Public Class cUtils
             If IsNumeric(strValue) = False Then
                 strOut = strNoData
                 bReturn = False
-                iErrCode = 2
+                iErrCode = ValidationErrCode.NotNumeric
             Else
                 ' This compares against the largest 32-bit Integer and runs before the length
                 ' tests. Anything above it returns code 4, the same code as too many digits.
-                If strValue > 2147483647 Then
+                If strValue > Integer.MaxValue Then
                     strOut = strNoData
-                    iErrCode = 4
+                    iErrCode = ValidationErrCode.LengthExceeded
                     bReturn = False
                 Else
 
                     ' strMin and strMax count digits here, not the amount's value.
                     If Len(strValue) < CInt(strMin) Then
                         strOut = strNoData
-                        iErrCode = 5
+                        iErrCode = ValidationErrCode.LengthShortage
                         bReturn = False
                     Else
                         If Len(strValue) > CInt(strMax) Then
                             strOut = strNoData
-                            iErrCode = 4
+                            iErrCode = ValidationErrCode.LengthExceeded
                             bReturn = False
                         Else
                             strOut = strValue
@@ -362,12 +362,12 @@ Public Class cUtils
                 ' here with code 5 only when strMin is above zero.
                 If Len(strValue) < CInt(strMin) Then
                     strOut = strNoData
-                    iErrCode = 5
+                    iErrCode = ValidationErrCode.LengthShortage
                     bReturn = False
                 Else
                     If Len(strValue) > CInt(strMax) Then
                         strOut = strNoData
-                        iErrCode = 4
+                        iErrCode = ValidationErrCode.LengthExceeded
                         bReturn = False
                     Else
                         strOut = strValue
@@ -378,12 +378,12 @@ Public Class cUtils
         Else
             If Len(strValue) < CInt(strMin) Then
                 strOut = strNoData
-                iErrCode = 5
+                iErrCode = ValidationErrCode.LengthShortage
                 bReturn = False
             Else
                 If Len(strValue) > CInt(strMax) Then
                     strOut = strNoData
-                    iErrCode = 4
+                    iErrCode = ValidationErrCode.LengthExceeded
                     bReturn = False
                 Else
                     strOut = strValue
@@ -405,18 +405,18 @@ Public Class cUtils
                 If IsNumeric(strValue) = False Then
                     strOut = strNoData
                     bReturn = False
-                    iErrCode = 2
+                    iErrCode = ValidationErrCode.NotNumeric
                 Else
                     ' The ID must be numeric first, then its character count, not its value, is
                     ' checked against the limits.
                     If Len(strValue) < CInt(strMin) Then
                         strOut = strNoData
-                        iErrCode = 5
+                        iErrCode = ValidationErrCode.LengthShortage
                         bReturn = False
                     Else
                         If Len(strValue) > CInt(strMax) Then
                             strOut = strNoData
-                            iErrCode = 4
+                            iErrCode = ValidationErrCode.LengthExceeded
                             bReturn = False
                         Else
                             strOut = strValue
@@ -428,22 +428,22 @@ Public Class cUtils
         Else
             If Len(strValue) = 0 Then
                 strOut = strNoData
-                iErrCode = 3
+                iErrCode = ValidationErrCode.NoValue
                 bReturn = False
             Else
                 If IsNumeric(strValue) = False Then
                     strOut = strNoData
                     bReturn = False
-                    iErrCode = 2
+                    iErrCode = ValidationErrCode.NotNumeric
                 Else
                     If Len(strValue) < CInt(strMin) Then
                         strOut = strNoData
-                        iErrCode = 5
+                        iErrCode = ValidationErrCode.LengthShortage
                         bReturn = False
                     Else
                         If Len(strValue) > CInt(strMax) Then
                             strOut = strNoData
-                            iErrCode = 4
+                            iErrCode = ValidationErrCode.LengthExceeded
                             bReturn = False
                         Else
                             strOut = strValue
@@ -469,21 +469,21 @@ Public Class cUtils
                 If IsNumeric(strValue) = False Then
                     strOut = strNoData
                     bReturn = False
-                    iErrCode = 2
+                    iErrCode = ValidationErrCode.NotNumeric
                 Else
                     ' A fractional value is rounded before the range test, so "12.5" is compared
                     ' as 12. The value is read as a Double, so text beyond the Integer range is
                     ' out of range rather than an overflow.
                     If Math.Round(CDbl(strValue)) < CInt(strMin) Then
                         strOut = strNoData
-                        ' Both limits return code 6, so the caller cannot tell a low value from a
-                        ' high one.
-                        iErrCode = 6
+                        ' Both limits return ValueTooLow (code 6), so the caller cannot tell a low value
+                        ' from a high one.
+                        iErrCode = ValidationErrCode.ValueTooLow
                         bReturn = False
                     Else
                         If Math.Round(CDbl(strValue)) > CInt(strMax) Then
                             strOut = strNoData
-                            iErrCode = 6
+                            iErrCode = ValidationErrCode.ValueTooLow
                             bReturn = False
                         Else
                             strOut = strValue
@@ -496,22 +496,22 @@ Public Class cUtils
         Else
             If Len(strValue) = 0 Then
                 strOut = strNoData
-                iErrCode = 3
+                iErrCode = ValidationErrCode.NoValue
                 bReturn = False
             Else
                 If IsNumeric(strValue) = False Then
                     strOut = strNoData
                     bReturn = False
-                    iErrCode = 2
+                    iErrCode = ValidationErrCode.NotNumeric
                 Else
                     If Math.Round(CDbl(strValue)) < CInt(strMin) Then
                         strOut = strNoData
-                        iErrCode = 6
+                        iErrCode = ValidationErrCode.ValueTooLow
                         bReturn = False
                     Else
                         If Math.Round(CDbl(strValue)) > CInt(strMax) Then
                             strOut = strNoData
-                            iErrCode = 6
+                            iErrCode = ValidationErrCode.ValueTooLow
                             bReturn = False
                         Else
                             strOut = strValue

@@ -82,7 +82,7 @@ Public Class frmCategoryEdit
 
         ' lngParentID is 0 unless an Edit load succeeded. The list is built for category type 1,
         ' the same type Submit saves.
-        cbParent.DataSource() = objCategory.OptionGetCategories(modCommon.g_iGroupID, 1, FormAction.Add, intSelectedIndex, lngParentID, True, False)
+        cbParent.DataSource() = objCategory.OptionGetCategories(modCommon.g_iGroupID, CATEGORY_TYPE_ID_COINS, CATEGORY_SORT_CATEGORY_ID, intSelectedIndex, lngParentID, True, False)
         cbParent.DisplayMember() = "ItemName"
         cbParent.ValueMember() = "ItemID"
         ' Assigning the data source and index raises the change handlers that enable Submit, as
@@ -111,7 +111,7 @@ Public Class frmCategoryEdit
         objCategory.CategoryDesc = txtDesc.Text
         ' Depends on ValueMember being "ItemID"; CInt turns a missing selection (Nothing) into 0.
         objCategory.ParentID = CInt(cbParent.SelectedValue)
-        objCategory.CategoryTypeID = 1
+        objCategory.CategoryTypeID = CATEGORY_TYPE_ID_COINS
 
         ' call function
         If (objCategory.CategoryUpdate(m_iFormAction, modCommon.g_iGroupID, m_iCategoryID, objErrors) = False) Then

@@ -102,7 +102,7 @@ Public Class frmCategoryList
         ' grid stays bound to the table that ClearGrid just emptied, so the list shows no rows.
         If objCategory.GetCategories(g_iGroupID, _
                                       -1, _
-                                      1, _
+                                      CATEGORY_SORT_CATEGORY_ID, _
                                       objDT, _
                                       objDS, _
                                       m_strMappingName, _
@@ -289,9 +289,9 @@ Public Class frmCategoryList
             ' CStr followed by CInt turns the cell text back into the ID, for example "12" becomes
             ' 12.
             objchildEditform.CategoryID = CInt(strID)
-            ' Mode 2 with CategoryID set opens an existing category. butAdd_Click uses mode 1 for
-            ' a new one.
-            objchildEditform.FormMode = 2
+            ' Edit mode with CategoryID set opens an existing category. butAdd_Click uses Add mode
+            ' for a new one.
+            objchildEditform.FormMode = FormAction.Edit
 
             ' Show opens the edit form without blocking, so this list stays usable and several
             ' edit forms can be open at once. The list does not reload by itself; RefreshScreen
@@ -368,8 +368,8 @@ Public Class frmCategoryList
                     ByVal e As System.EventArgs) Handles butAdd.Click
 
         Dim objchildEditform As New frmCategoryEdit
-        ' Mode 1 opens the edit form for a new category, with no CategoryID set.
-        objchildEditform.FormMode = 1
+        ' Add mode opens the edit form for a new category, with no CategoryID set.
+        objchildEditform.FormMode = FormAction.Add
 
         objchildEditform.Show()
         

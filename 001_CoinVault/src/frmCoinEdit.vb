@@ -17,10 +17,10 @@ Public Class frmCoinEdit
     ''' </summary>
     Private m_iCoinID As Integer = -1
     ''' <summary>
-    ''' 1 adds a new coin and 2 edits the coin in m_iCoinID. The save message and the
+    ''' Add adds a new coin and Edit edits the coin in m_iCoinID. The save message and the
     ''' DisplayContents branches test these two values.
     ''' </summary>
-    Private m_iFormAction As Integer = 1
+    Private m_iFormAction As Integer = FormAction.Add
     ''' <summary>
     ''' True once the slot shows a picture. It decides whether that slot's image dialog opens in
     ''' mode 2.
@@ -29,12 +29,12 @@ Public Class frmCoinEdit
     Private m_bImage2Editable As Boolean = False
     Private m_bImage3Editable As Boolean = False
     ''' <summary>
-    ''' 6 means no change to that slot. The only other value set in this form is the image dialog's
-    ''' FormMode.
+    ''' DoNothing means no change to that slot. The only other value set in this form is the image
+    ''' dialog's FormMode.
     ''' </summary>
-    Private m_iImage1FormMode As Integer = 6
-    Private m_iImage2FormMode As Integer = 6
-    Private m_iImage3FormMode As Integer = 6
+    Private m_iImage1FormMode As Integer = FormAction.DoNothing
+    Private m_iImage2FormMode As Integer = FormAction.DoNothing
+    Private m_iImage3FormMode As Integer = FormAction.DoNothing
     Private m_iCategoryIDInitial As Integer = 0
     Private m_iConditionIDInitial As Integer = 0
     Private m_iConditionBasisIDInitial As Integer = 0
@@ -195,15 +195,15 @@ Public Class frmCoinEdit
 
             butDelete.Enabled = False
             m_bDataChanged = False
-            m_iImage1FormMode = 6
-            m_iImage2FormMode = 6
-            m_iImage3FormMode = 6
+            m_iImage1FormMode = FormAction.DoNothing
+            m_iImage2FormMode = FormAction.DoNothing
+            m_iImage3FormMode = FormAction.DoNothing
             cbPDate.ShowCheckBox = True
             cbCDate.ShowCheckBox = True
 
             ' Mode 2 loads an existing coin by m_iCoinID. If GetCoin fails, the lists still fall
             ' back to the *Initial IDs.
-            If m_iFormAction = 2 Then
+            If m_iFormAction = FormAction.Edit Then
                 Dim arrErrors As New ArrayList
                 Dim objCoin As New cCoin
                 Dim bitmapImage As Bitmap = Nothing
@@ -315,7 +315,7 @@ Public Class frmCoinEdit
 
             'Category
             Dim objCat As New cCategory
-            cbCategory.DataSource = objCat.OptionGetCategories(g_iGroupID, 1, 2, iIndex, iCategoryID, False, True)
+            cbCategory.DataSource = objCat.OptionGetCategories(g_iGroupID, CATEGORY_TYPE_ID_COINS, CATEGORY_SORT_NAME, iIndex, iCategoryID, False, True)
             cbCategory.DisplayMember = "ItemName"
             cbCategory.ValueMember = "ItemID"
             ' SelectedIndex uses iIndex as it stands after the Option call just above. The same
@@ -326,34 +326,34 @@ Public Class frmCoinEdit
 
             'coin condition
             Dim objLookup As New cLookup
-            cbCondition.DataSource = objLookup.OptionGetLookupValues("COINCONDITION", 2, iIndex, iConditionID)
+            cbCondition.DataSource = objLookup.OptionGetLookupValues(LOOKUP_CODE_CONDITION, 2, iIndex, iConditionID)
             cbCondition.DisplayMember = "ItemName"
             cbCondition.ValueMember = "ItemID"
             cbCondition.SelectedIndex = iIndex
 
-            cbQtyType.DataSource = objLookup.OptionGetLookupValues("QTYTYPE", 2, iIndex, iQtyTypeID)
+            cbQtyType.DataSource = objLookup.OptionGetLookupValues(LOOKUP_CODE_QTYTYPE, 2, iIndex, iQtyTypeID)
             cbQtyType.DisplayMember = "ItemName"
             cbQtyType.ValueMember = "ItemID"
             cbQtyType.SelectedIndex = iIndex
 
 
-            cbBasedOn.DataSource = objLookup.OptionGetLookupValues("BASEDON", 2, iIndex, iConditionBasisID)
+            cbBasedOn.DataSource = objLookup.OptionGetLookupValues(LOOKUP_CODE_BASEDON, 2, iIndex, iConditionBasisID)
             cbBasedOn.DisplayMember = "ItemName"
             cbBasedOn.ValueMember = "ItemID"
             cbBasedOn.SelectedIndex = iIndex
 
             'location
-            cbLocation.DataSource = objLookup.OptionGetLookupValues("LOCATION", 2, iIndex, iLocationID)
+            cbLocation.DataSource = objLookup.OptionGetLookupValues(LOOKUP_CODE_LOCATION, 2, iIndex, iLocationID)
             cbLocation.DisplayMember = "ItemName"
             cbLocation.ValueMember = "ItemID"
             cbLocation.SelectedIndex = iIndex
 
-            cbPUnits.DataSource = objLookup.OptionGetLookupValues("PRICING", 2, iIndex, iPurchUnitID)
+            cbPUnits.DataSource = objLookup.OptionGetLookupValues(LOOKUP_CODE_PRICING, 2, iIndex, iPurchUnitID)
             cbPUnits.DisplayMember = "ItemName"
             cbPUnits.ValueMember = "ItemID"
             cbPUnits.SelectedIndex = iIndex
 
-            cbCUnits.DataSource = objLookup.OptionGetLookupValues("PRICING", 2, iIndex, iCurrentUnitID)
+            cbCUnits.DataSource = objLookup.OptionGetLookupValues(LOOKUP_CODE_PRICING, 2, iIndex, iCurrentUnitID)
             cbCUnits.DisplayMember = "ItemName"
             cbCUnits.ValueMember = "ItemID"
             cbCUnits.SelectedIndex = iIndex
@@ -371,7 +371,7 @@ Public Class frmCoinEdit
             txtYear.Focus()
 
             ' Defaults for a new entry are applied last, after the lists are bound.
-            If m_iFormAction = 1 Then SetTempData()
+            If m_iFormAction = FormAction.Add Then SetTempData()
 
         Catch excError As Exception
             MsgBox(excError.Message, m_objMsgBoxStyleEntryError, "Coin Vault")
@@ -435,21 +435,21 @@ Public Class frmCoinEdit
             End If
             objCoin.PurchVendorID = CInt(cbPFrom.SelectedValue)
 
-            ' Mode 6 means the slot was not touched. Any other value came from the image dialog,
+            ' DoNothing means the slot was not touched. Any other value came from the image dialog,
             ' and arrAttachments for that slot must then hold an entry.
             objCoin.Image1FormMode = m_iImage1FormMode
             objCoin.Image2FormMode = m_iImage2FormMode
             objCoin.Image3FormMode = m_iImage3FormMode
 
-            If m_iImage1FormMode <> 6 Then 'go get image if any action happened
+            If m_iImage1FormMode <> FormAction.DoNothing Then 'go get image if any action happened
                 objCoin.ImageFile1 = arrAttachments(0).FileName
                 objCoin.ImageDesc1 = arrAttachments(0).Description
             End If
-            If m_iImage2FormMode <> 6 Then 'go get image if any action happened
+            If m_iImage2FormMode <> FormAction.DoNothing Then 'go get image if any action happened
                 objCoin.ImageFile2 = arrAttachments(1).FileName
                 objCoin.ImageDesc2 = arrAttachments(1).Description
             End If
-            If m_iImage3FormMode <> 6 Then 'go get image if any action happened
+            If m_iImage3FormMode <> FormAction.DoNothing Then 'go get image if any action happened
                 objCoin.ImageFile3 = arrAttachments(2).FileName
                 objCoin.ImageDesc3 = arrAttachments(2).Description
             End If
@@ -457,7 +457,7 @@ Public Class frmCoinEdit
             If objCoin.CoinUpdate(m_iFormAction, g_iGroupID, g_iAccountID, m_iCoinID, arrErrors) = False Then
                 MsgBox(ConvertErrorArrayToString(arrErrors), m_objMsgBoxStyleEntryError, "Coin Vault")
             Else
-                If m_iFormAction = 2 Then
+                If m_iFormAction = FormAction.Edit Then
                     strMessage = "Entry updated"
                 Else
                     strMessage = "Entry added"
@@ -472,7 +472,7 @@ Public Class frmCoinEdit
             ' The list form, when open, is refreshed after every save attempt, whether it
             ' succeeded or failed.
             If IsNothing(g_frmCoinList) = False Then
-                g_frmCoinList.GridRowInitial = 2
+                g_frmCoinList.GridRowInitial = InitialGridRow.Bottom
                 g_frmCoinList.RefreshScreen()
             End If
             objCoin = Nothing
@@ -533,7 +533,7 @@ Public Class frmCoinEdit
         End If
         ' Mode 1 and an ID of -1 make the next save add a new coin instead of overwriting the one
         ' just saved.
-        m_iFormAction = 1
+        m_iFormAction = FormAction.Add
         ' m_bLoadMode is still True from ContentUpdate, so clearing the fields does not re-enable
         ' the buttons.
         txtDesc.Text = ""
@@ -559,10 +559,10 @@ Public Class frmCoinEdit
     Private Sub butApply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butApply.Click
         ' Once saved, the next save updates the coin in m_iCoinID, whose pictures are stored.
         If ContentUpdate() Then
-            m_iFormAction = 2
-            m_iImage1FormMode = 6
-            m_iImage2FormMode = 6
-            m_iImage3FormMode = 6
+            m_iFormAction = FormAction.Edit
+            m_iImage1FormMode = FormAction.DoNothing
+            m_iImage2FormMode = FormAction.DoNothing
+            m_iImage3FormMode = FormAction.DoNothing
         End If
         btnSubmit.Enabled = False
         butApply.Enabled = False
@@ -583,20 +583,20 @@ Public Class frmCoinEdit
         Dim objImageEdit As New frmImageEdit
         objImageEdit.CoinID = m_iCoinID
         objImageEdit.Slot = iSlot
-        objImageEdit.FormMode = 1
+        objImageEdit.FormMode = FormAction.Add
 
         Select Case iSlot
             Case 1
                 If m_bImage1Editable = True Then
-                    objImageEdit.FormMode = 2
+                    objImageEdit.FormMode = FormAction.Edit
                 End If
             Case 2
                 If m_bImage2Editable = True Then
-                    objImageEdit.FormMode = 2
+                    objImageEdit.FormMode = FormAction.Edit
                 End If
             Case 3
                 If m_bImage3Editable = True Then
-                    objImageEdit.FormMode = 2
+                    objImageEdit.FormMode = FormAction.Edit
                 End If
         End Select
 
@@ -776,7 +776,7 @@ Public Class frmCoinEdit
         m_iCoinID = g_frmCoinList.GetNextCoinID
         ' Stepping always opens the target in mode 2, then reruns the Load handler to redisplay
         ' it.
-        m_iFormAction = 2
+        m_iFormAction = FormAction.Edit
         frmCoinEdit_Load(sender, e)
     End Sub
 
@@ -786,13 +786,14 @@ Public Class frmCoinEdit
             If iResponse = MsgBoxResult.No Then Exit Sub
         End If
         m_iCoinID = g_frmCoinList.GetPrevCoinID
-        m_iFormAction = 2
+        m_iFormAction = FormAction.Edit
         frmCoinEdit_Load(sender, e)
     End Sub
 
 #Region "Class_Definitions"
     ''' <summary>
-    ''' Holds the file path and caption for one image slot, read when a slot's mode is no longer 6.
+    ''' Holds the file path and caption for one image slot, read when a slot's mode is no longer
+    ''' DoNothing.
     ''' </summary>
     Public Class cAttachments
         Private m_strFileName As String = ""

@@ -76,7 +76,7 @@ Public Class frmCoinList
         Dim objDT As DataTable
 
         ClearGrid()
-        If objCoin.GetCoins(g_iGroupID, g_iAccountID, 1, objDT, m_objDS, m_strMappingName, arrErrors, m_iCategoryID) Then
+        If objCoin.GetCoins(g_iGroupID, g_iAccountID, cCoin.CoinSortIDs.ByCoinID, objDT, m_objDS, m_strMappingName, arrErrors, m_iCategoryID) Then
             BindReadOnlyGrid(gridList, m_objDS, m_strMappingName)
             If m_iGridRowInitial = InitialGridRow.Bottom Then
                 gridList.CurrentRowIndex = objDT.Rows.Count - 1
@@ -209,7 +209,7 @@ Public Class frmCoinList
 
         Dim objchildEditform As New frmCoinEdit
         objchildEditform.CoinID = CInt(m_objDS.Tables(m_strMappingName).DefaultView(gridList.CurrentRowIndex)("CoinID"))
-        objchildEditform.FormMode = 2
+        objchildEditform.FormMode = FormAction.Edit
         objchildEditform.MdiParent = g_frmSplit
         objchildEditform.Show()
     End Sub
@@ -218,7 +218,7 @@ Public Class frmCoinList
 #Region "Button Handlers"
     Private Sub butAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butAdd.Click
         Dim objchildEditform As New frmCoinEdit
-        objchildEditform.FormMode = 1
+        objchildEditform.FormMode = FormAction.Add
         objchildEditform.CategoryIDInitial = Math.Max(m_iCategoryID, 0)
         objchildEditform.ConditionIDInitial = g_iConditionIDInitial
         objchildEditform.ConditionBasisIDInitial = g_iConditionBasisIDInitial

@@ -82,13 +82,13 @@ Public Class frmCoinSearch
         Dim iIndex As Integer = 0
         Dim objLookup As New cLookup
 
-        BindList(cbCategory, New cCategory().OptionGetCategories(g_iGroupID, 1, 2, iIndex, 0, False, True), iIndex)
-        BindList(cbCondition, objLookup.OptionGetLookupValues("COINCONDITION", 2, iIndex, 0), iIndex)
-        BindList(cbQtyType, objLookup.OptionGetLookupValues("QTYTYPE", 2, iIndex, 0), iIndex)
-        BindList(cbBasedOn, objLookup.OptionGetLookupValues("BASEDON", 2, iIndex, 0), iIndex)
-        BindList(cbLocation, objLookup.OptionGetLookupValues("LOCATION", 2, iIndex, 0), iIndex)
-        BindList(cbPUnits, objLookup.OptionGetLookupValues("PRICING", 2, iIndex, 0), iIndex)
-        BindList(cbCUnits, objLookup.OptionGetLookupValues("PRICING", 2, iIndex, 0), iIndex)
+        BindList(cbCategory, New cCategory().OptionGetCategories(g_iGroupID, CATEGORY_TYPE_ID_COINS, CATEGORY_SORT_NAME, iIndex, 0, False, True), iIndex)
+        BindList(cbCondition, objLookup.OptionGetLookupValues(LOOKUP_CODE_CONDITION, 2, iIndex, 0), iIndex)
+        BindList(cbQtyType, objLookup.OptionGetLookupValues(LOOKUP_CODE_QTYTYPE, 2, iIndex, 0), iIndex)
+        BindList(cbBasedOn, objLookup.OptionGetLookupValues(LOOKUP_CODE_BASEDON, 2, iIndex, 0), iIndex)
+        BindList(cbLocation, objLookup.OptionGetLookupValues(LOOKUP_CODE_LOCATION, 2, iIndex, 0), iIndex)
+        BindList(cbPUnits, objLookup.OptionGetLookupValues(LOOKUP_CODE_PRICING, 2, iIndex, 0), iIndex)
+        BindList(cbCUnits, objLookup.OptionGetLookupValues(LOOKUP_CODE_PRICING, 2, iIndex, 0), iIndex)
         BindList(cbPFrom, New cVendor().OptionGetVendors(2, iIndex, 0), iIndex)
         BindReadOnlyGrid(gridResults, m_strMappingName)
     End Sub
@@ -136,7 +136,7 @@ Public Class frmCoinSearch
         If Not IsNothing(gridResults.DataSource) Then
             CType(gridResults.DataSource, DataSet).Tables(0).Clear()
         End If
-        If objCoin.SearchCoin(g_iGroupID, g_iAccountID, 1, objDT, objDS, m_strMappingName, vSearchFor, arrErrors) Then
+        If objCoin.SearchCoin(g_iGroupID, g_iAccountID, cCoin.CoinSortIDs.ByCoinID, objDT, objDS, m_strMappingName, vSearchFor, arrErrors) Then
             BindReadOnlyGrid(gridResults, objDS, m_strMappingName)
         ElseIf arrErrors.Count > 0 Then
             MsgBox(ConvertErrorArrayToString(arrErrors), m_objMsgBoxStyleEntryError, "Coin Vault")
@@ -151,7 +151,7 @@ Public Class frmCoinSearch
 
         Dim objchildEditform As New frmCoinEdit
         objchildEditform.CoinID = CInt(objView(gridResults.CurrentRowIndex)("CoinID"))
-        objchildEditform.FormMode = 2
+        objchildEditform.FormMode = FormAction.Edit
         objchildEditform.MdiParent = g_frmSplit
         objchildEditform.Show()
     End Sub

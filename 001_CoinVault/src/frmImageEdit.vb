@@ -4,7 +4,7 @@ Imports System.IO
 
 ''' <summary>
 ''' The dialog for one image slot of the coin form: an image file and its title. On OK the slot's
-''' entry of g_frmCoinEdit.arrAttachments holds them; FormMode (1 new, 2 replaced) is left for
+''' entry of g_frmCoinEdit.arrAttachments holds them; FormMode (Add new, Edit replaced) is left for
 ''' frmCoinEdit to read.
 ''' </summary>
 Public Class frmImageEdit
@@ -12,7 +12,7 @@ Public Class frmImageEdit
 
     Private m_iCoinID As Integer = -1
     Private m_iSlot As Integer = 1
-    Private m_iFormAction As Integer = 1
+    Private m_iFormAction As Integer = FormAction.Add
 
     Public Sub New()
         MyBase.New()

@@ -64,7 +64,7 @@ Public Class frmSplit
         objNodes(CATEGORY_ROOT_ID) = objRoot
         treeCategories.Nodes.Add(objRoot)
 
-        If objCategory.GetCategories(g_iGroupID, -1, 1, objDT, objDS, m_strMappingName, arrErrors, -1) Then
+        If objCategory.GetCategories(g_iGroupID, -1, CATEGORY_SORT_CATEGORY_ID, objDT, objDS, m_strMappingName, arrErrors, -1) Then
             For Each objRow As DataRow In objDT.Rows
                 Dim objNode As New MyTreeNode(objRow("CategoryName"))
                 objNode.CategoryID = CInt(objRow("CategoryID"))
