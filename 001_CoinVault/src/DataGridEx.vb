@@ -262,7 +262,7 @@ Partial Public Class DataGridEx
         Try
             Dim intRow As Integer
             Dim intColumn As Integer
-            Dim sngColumnWidth As Integer
+            Dim intColumnWidth As Integer
             Dim objTable As DataTable
             Dim objGraphics As Graphics
             Dim objFont As Font
@@ -295,20 +295,20 @@ Partial Public Class DataGridEx
                 ' CreateTableStyle also adds the new style to TableStyles.
                 If tblStyle Is Nothing Then tblStyle = CreateTableStyle(objTable)
                 ' Set up the variables to be used and calculate the width required by the header name
-                sngColumnWidth = tblStyle.GridColumnStyles(objTable.Columns(intColumn).ColumnName).Width
+                intColumnWidth = tblStyle.GridColumnStyles(objTable.Columns(intColumn).ColumnName).Width
                 objGraphics = CreateGraphics()
                 objFont = Font
                 ' Loop through each row, calculating the distance (width) required
                 For intRow = 0 To objTable.Rows.Count - 1
                     ' Cells are measured in the grid's body Font. For example, a current width
                     ' of 80 and a widest text of 93.6 px give 94, then 104 after padding.
-                    sngColumnWidth = CInt(Math.Max(sngColumnWidth, objGraphics.MeasureString(CType(objTable.Rows(intRow)(intColumn), String), objFont).Width))
+                    intColumnWidth = CInt(Math.Max(intColumnWidth, objGraphics.MeasureString(CType(objTable.Rows(intRow)(intColumn), String), objFont).Width))
                 Next intRow
                 objGraphics.Dispose()
-                sngColumnWidth = sngColumnWidth + 10
+                intColumnWidth = intColumnWidth + 10
                 ' Does the column width have to be adjusted ??
-                If sngColumnWidth > tblStyle.GridColumnStyles(objTable.Columns(intColumn).ColumnName).Width Then
-                    tblStyle.GridColumnStyles(objTable.Columns(intColumn).ColumnName).Width = sngColumnWidth
+                If intColumnWidth > tblStyle.GridColumnStyles(objTable.Columns(intColumn).ColumnName).Width Then
+                    tblStyle.GridColumnStyles(objTable.Columns(intColumn).ColumnName).Width = intColumnWidth
                 End If
             End If
         Catch ex As System.Exception
@@ -685,44 +685,44 @@ Partial Public Class DataGridEx
     Public Sub PaintHeaderCell(ByVal g As Graphics, ByVal Sentence As String, ByVal F As Font, ByVal br As Brush, ByVal Bounds As Rectangle, ByVal offsetx As Integer, ByVal offsety As Integer)
         ' simple Statusmethode Setzt längstens bis zu maxanzahl Headerzeilen. ersetzt mit ... wenn es nötig wäre mehr zu setzen.
         Dim lz(protNRowsInCaption - 1) As String
-        Dim WarpBasket As String
+        Dim FittingLine As String
         Dim i As Integer
         ' Consecutive blanks give empty tokens.
         Dim Ar() As String = Sentence.Split(New Char() {" "c}) 'Tokenisierung am Blank
         Dim ln As Integer
         Dim LineLength As Integer
         Dim Start As Integer
-        Dim StringTeip As String
-        Dim SizeSteere As Integer
+        Dim CurrentLine As String
+        Dim TextWidth As Integer
         Dim SizeF As SizeF
         ln = 0
-        StringTeip = ""
-        WarpBasket = StringTeip
+        CurrentLine = ""
+        FittingLine = CurrentLine
         For i = 0 To protNRowsInCaption - 1
             lz(i) = ""
         Next
         For i = 0 To Ar.Length - 1
-            If StringTeip <> "" Then
-                StringTeip += " " + Ar(i)
+            If CurrentLine <> "" Then
+                CurrentLine += " " + Ar(i)
 
             Else
-                StringTeip = Ar(i)
-                WarpBasket = StringTeip
+                CurrentLine = Ar(i)
+                FittingLine = CurrentLine
             End If
-            SizeF = g.MeasureString(StringTeip, F)
+            SizeF = g.MeasureString(CurrentLine, F)
             LineLength = CInt(SizeF.Width)
             If LineLength >= Bounds.Width Then
-                ' WarpBasket holds the line as it was before this word was added.
-                lz(ln) = WarpBasket
+                ' FittingLine holds the line as it was before this word was added.
+                lz(ln) = FittingLine
 
                 ' A word that overflows on its own takes a full line and is clipped later.
                 ' Otherwise the word moves to the next line.
-                If StringTeip <> Ar(i) Then
-                    StringTeip = Ar(i)
-                    WarpBasket = Ar(i)
+                If CurrentLine <> Ar(i) Then
+                    CurrentLine = Ar(i)
+                    FittingLine = Ar(i)
                 Else
-                    StringTeip = ""
-                    WarpBasket = ""
+                    CurrentLine = ""
+                    FittingLine = ""
                 End If
 
                 If ln = protNRowsInCaption - 1 And i <= Ar.Length - 1 Then
@@ -732,10 +732,10 @@ Partial Public Class DataGridEx
                     ln += 1
                 End If
             Else
-                WarpBasket = StringTeip
+                FittingLine = CurrentLine
             End If
             If i = Ar.Length - 1 And (ln <> protNRowsInCaption) Then
-                lz(ln) = StringTeip
+                lz(ln) = CurrentLine
             End If
         Next
         Dim vLines As Integer
@@ -745,18 +745,18 @@ Partial Public Class DataGridEx
         Dim vPos As Integer = (Bounds.Height Mod F.Height) \ 2
         For i = 0 To vLines
             SizeF = g.MeasureString(lz(i), F)
-            SizeSteere = CInt(SizeF.Width)
-            If SizeSteere < Bounds.Width Then
+            TextWidth = CInt(SizeF.Width)
+            If TextWidth < Bounds.Width Then
                 ' For example, a width of 80 and text of 50 start at 15.
-                Start = (Bounds.Width - SizeSteere) \ 2
+                Start = (Bounds.Width - TextWidth) \ 2
             Else
                 ' Zero or negative width stops drawing. Otherwise the trimming loop could not
                 ' end.
                 If Bounds.Width <= 0 Then Exit For
-                Do While SizeSteere >= Bounds.Width
+                Do While TextWidth >= Bounds.Width
                     lz(i) = lz(i).Substring(0, lz(i).Length - 1)
                     SizeF = g.MeasureString(lz(i), F)
-                    SizeSteere = CInt(SizeF.Width)
+                    TextWidth = CInt(SizeF.Width)
                 Loop
                 Start = 0
             End If
@@ -779,8 +779,8 @@ Partial Public Class DataGridEx
         ' Only the first RowsInCaption words are measured. For example, with 3 rows, "Year of
         ' Mint Issue" measures only "Year", "of" and "Mint".
         Dim Ar() As String = Text.Split(New Char() {" "c}) 'Tokenisierung am Blank
-        Dim LineLength(CType(Ar.Length - 1, Integer)) As Integer
-        Dim lines As Integer = System.Math.Min(CType(LineLength.Length - 1, Integer), protNRowsInCaption - 1)
+        Dim LineLength(Ar.Length - 1) As Integer
+        Dim lines As Integer = System.Math.Min(LineLength.Length - 1, protNRowsInCaption - 1)
         ' Starts at 0, so an empty title yields 0.
         Dim maxlength As Integer 'Breite der Schmalsteilchen
         Dim F As Font 'Schriftart festlegen

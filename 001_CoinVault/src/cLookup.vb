@@ -90,7 +90,7 @@ Public Class cLookup
         Dim objRow As DataRow
         Dim objOptionTable As DataTable
         Dim strTable As String
-        Dim uBound As Integer
+        Dim iRow As Integer
         Dim drw As DataRow
         Dim objView As DataView
         Dim alParams As ArrayList
@@ -116,7 +116,7 @@ Public Class cLookup
                 blnOK = Me.GetLookupValues(strLookupName, iSortID, objDT, objDS, strTable, alParams)
                 ' The placeholder row sits at index 0, so data rows start at 1. When no row
                 ' matches, iSelectedIndex stays 0 and the placeholder is selected.
-                uBound = 1
+                iRow = 1
                 If blnOK = True Then
                     For Each drw In objDT.Rows
                         objRow = objOptionTable.NewRow()
@@ -128,10 +128,10 @@ Public Class cLookup
                         ' stored value they want preselected. The default of 0 selects nothing
                         ' unless a row has value 0.
                         If iLookupIDChk = lLookupID Then
-                            iSelectedIndex = uBound
+                            iSelectedIndex = iRow
                         End If
                         objRow = Nothing
-                        uBound += 1
+                        iRow += 1
                     Next
                 End If
                 ' The DataView is returned as the ICollection that list controls bind to.
@@ -252,8 +252,8 @@ Public Class cLookup
                 objDT = objDS.Tables(strTableName)
                 ' An empty result returns False, but objDT and objDS are still set to the
                 ' empty table.
-                Dim uBound As Integer = objDT.Rows.Count()
-                If uBound > 0 Then
+                Dim iCount As Integer = objDT.Rows.Count()
+                If iCount > 0 Then
                     blnOK = True
                 End If
                 objData = Nothing
@@ -301,10 +301,10 @@ Public Class cLookup
                 objData = New cSQLAccess
                 Dim objDS As DataSet = objData.RunSql(strQuery, strTable)
                 Dim objDT As DataTable = objDS.Tables(strTable)
-                Dim uBound As Integer = objDT.Rows.Count()
+                Dim iCount As Integer = objDT.Rows.Count()
                 ' Only the first row is read. When no row matches, the member fields keep
                 ' their previous values and the result is False.
-                If uBound > 0 Then
+                If iCount > 0 Then
                     m_iLookupID = objDT.Rows(0).Item("LookupID")
                     m_strLookupCode = objDT.Rows(0).Item("LookupCode")
                     m_strLookupName = objDT.Rows(0).Item("LookupName")
@@ -362,8 +362,8 @@ Public Class cLookup
                     strTableName = "Lookup"
                     objDS = objData.RunSql(strQuery, strTableName)
                     objDT = objDS.Tables(strTableName)
-                    Dim uBound As Integer = objDT.Rows.Count()
-                    If uBound > 0 Then
+                    Dim iCount As Integer = objDT.Rows.Count()
+                    If iCount > 0 Then
                         blnOK = True
                     End If
                     objData = Nothing

@@ -201,20 +201,20 @@ Public Class cUtils
 
         Dim bReturn As Boolean = False
         Dim bGoOn As Boolean
-        Dim bryValue1 As Object
+        Dim vPointPos As Object
 
         ' Padding makes amounts carry two decimal digits before the point is removed: "12" and
         ' "12." both become "1200", and "12.5" becomes "1250". An empty value stays empty.
-        bryValue1 = InStr(1, strValue, ".")
+        vPointPos = InStr(1, strValue, ".")
 
         If Len(strValue) = 0 Then
-        ElseIf bryValue1 = 0 Then       'not if no .
+        ElseIf vPointPos = 0 Then       'not if no .
             strValue = strValue + ".00"
         Else
             Dim strLen As Integer = strValue.length   'length of string
-            If bryValue1 = strLen Then
+            If vPointPos = strLen Then
                 strValue = strValue + "00"
-            ElseIf bryValue1 = strLen - 1 Then
+            ElseIf vPointPos = strLen - 1 Then
                 strValue = strValue + "0"
             End If
         End If
@@ -301,12 +301,12 @@ Public Class cUtils
             Exit Function
         End If
 
-        Dim bryInString As Object
+        Dim vFoundPos As Object
 
         ' CompareMethod.Text makes the match case-insensitive, so removing "t" also removes "T".
-        bryInString = InStr(1, strString, strRemoveString, CompareMethod.Text)
+        vFoundPos = InStr(1, strString, strRemoveString, CompareMethod.Text)
 
-        If bryInString = 0 Then
+        If vFoundPos = 0 Then
             RemoveVarStringFromString = strString
             Exit Function
         End If
@@ -326,9 +326,9 @@ Public Class cUtils
         ' input is enough to remove them all.
         For iStringOccurs = 0 To Len(strString) - 1
 
-            bryInString = InStr(1, strTestCopy, strRemoveString, CompareMethod.Text)
+            vFoundPos = InStr(1, strTestCopy, strRemoveString, CompareMethod.Text)
 
-            If bryInString = 0 Then
+            If vFoundPos = 0 Then
                 Exit For
             Else
                 iStrLen = Len(strTestCopy)
@@ -336,9 +336,9 @@ Public Class cUtils
 
                 ' For "12.50" with ".", the match is at 3: strPart1 is "12", and after the
                 ' adjustment Right takes 5 - 3 = 2 characters, "50".
-                strPart1 = Left(strTestCopy, bryInString - 1)
-                bryInString = bryInString + iSepLen - 1
-                strPart2 = Right(strTestCopy, iStrLen - bryInString)
+                strPart1 = Left(strTestCopy, vFoundPos - 1)
+                vFoundPos = vFoundPos + iSepLen - 1
+                strPart2 = Right(strTestCopy, iStrLen - vFoundPos)
 
                 strTestCopy = strPart1 & strPart2
 

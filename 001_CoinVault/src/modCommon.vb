@@ -239,9 +239,9 @@ Module modCommon
     Public Function ClearCoinVaultFromRegistry()
         Dim Result As Object = False
         Try
-            Dim HKCU As RegistryKey = Registry.CurrentUser.OpenSubKey("SOFTWARE", True)
-            Dim HKCUSoftware As RegistryKey = HKCU.OpenSubKey("PribeLix", True)
-            HKCUSoftware.DeleteSubKeyTree("CoinVault")
+            Dim HKCUSoftware As RegistryKey = Registry.CurrentUser.OpenSubKey("SOFTWARE", True)
+            Dim HKCUPribeLix As RegistryKey = HKCUSoftware.OpenSubKey("PribeLix", True)
+            HKCUPribeLix.DeleteSubKeyTree("CoinVault")
             Result = True
         Catch ex As Exception
         Finally
@@ -251,23 +251,23 @@ Module modCommon
 
     Public Function CreateDBSettingsInRegistry(ByVal strServerName As String, ByVal strDBName As String, ByVal strDBUserName As String, ByVal strDBPassword As String) As Boolean
         Dim Result As Boolean = True
-        Dim HKCUSoftwareESP As RegistryKey
+        Dim HKCUCoinVault As RegistryKey
+        Dim HKCUPribeLix As RegistryKey
         Dim HKCUSoftware As RegistryKey
-        Dim HKCU As RegistryKey
         Try
-            HKCU = Registry.CurrentUser.OpenSubKey("SOFTWARE", True)
-            HKCUSoftware = HKCU.OpenSubKey("PribeLix", True)
-            If IsNothing(HKCUSoftware) Then
-                HKCUSoftware = HKCU.CreateSubKey("PribeLix")
+            HKCUSoftware = Registry.CurrentUser.OpenSubKey("SOFTWARE", True)
+            HKCUPribeLix = HKCUSoftware.OpenSubKey("PribeLix", True)
+            If IsNothing(HKCUPribeLix) Then
+                HKCUPribeLix = HKCUSoftware.CreateSubKey("PribeLix")
             End If
-            HKCUSoftwareESP = HKCUSoftware.OpenSubKey("CoinVault", True)
-            If IsNothing(HKCUSoftwareESP) Then
-                HKCUSoftwareESP = HKCUSoftware.CreateSubKey("CoinVault")
+            HKCUCoinVault = HKCUPribeLix.OpenSubKey("CoinVault", True)
+            If IsNothing(HKCUCoinVault) Then
+                HKCUCoinVault = HKCUPribeLix.CreateSubKey("CoinVault")
             End If
-            HKCUSoftwareESP.SetValue("ServerName", strServerName)
-            HKCUSoftwareESP.SetValue("DBName", strDBName)
-            HKCUSoftwareESP.SetValue("DBUserName", strDBUserName)
-            HKCUSoftwareESP.SetValue("DBPassword", strDBPassword)
+            HKCUCoinVault.SetValue("ServerName", strServerName)
+            HKCUCoinVault.SetValue("DBName", strDBName)
+            HKCUCoinVault.SetValue("DBUserName", strDBUserName)
+            HKCUCoinVault.SetValue("DBPassword", strDBPassword)
 
         Catch ex As Exception
             Result = False
@@ -276,12 +276,12 @@ Module modCommon
             strMessage = strMessage & "Error source < " & ex.Source & " > " & vbCrLf
             MsgBox(strMessage, m_objMsgBoxStyleAppError, APP_TITLE)
         Finally
-            If Not IsNothing(HKCUSoftwareESP) Then HKCUSoftwareESP.Close()
+            If Not IsNothing(HKCUCoinVault) Then HKCUCoinVault.Close()
+            If Not IsNothing(HKCUPribeLix) Then HKCUPribeLix.Close()
             If Not IsNothing(HKCUSoftware) Then HKCUSoftware.Close()
-            If Not IsNothing(HKCU) Then HKCU.Close()
-            HKCUSoftwareESP = Nothing
+            HKCUCoinVault = Nothing
+            HKCUPribeLix = Nothing
             HKCUSoftware = Nothing
-            HKCU = Nothing
         End Try
         Return Result
     End Function
@@ -289,15 +289,15 @@ Module modCommon
     Public Function ReadDBSettingsFromRegistry(ByRef strServerName As String, ByRef strDBName As String, ByRef strDBUserName As String, ByRef strDBPassword As String) As Boolean
         Dim Result As Boolean = False
         Try
-            Dim HKCU As RegistryKey = Registry.CurrentUser.OpenSubKey("SOFTWARE", True)
-            Dim HKCUSoftware As RegistryKey = HKCU.OpenSubKey("PribeLix")
-            If Not IsNothing(HKCUSoftware) Then
-                Dim HKCUSoftwareESP As RegistryKey = HKCUSoftware.OpenSubKey("CoinVault")
-                If Not IsNothing(HKCUSoftwareESP) Then
-                    strServerName = HKCUSoftwareESP.GetValue("ServerName").ToString()
-                    strDBName = HKCUSoftwareESP.GetValue("DBName").ToString()
-                    strDBUserName = HKCUSoftwareESP.GetValue("DBUserName").ToString()
-                    strDBPassword = HKCUSoftwareESP.GetValue("DBPassword").ToString()
+            Dim HKCUSoftware As RegistryKey = Registry.CurrentUser.OpenSubKey("SOFTWARE", True)
+            Dim HKCUPribeLix As RegistryKey = HKCUSoftware.OpenSubKey("PribeLix")
+            If Not IsNothing(HKCUPribeLix) Then
+                Dim HKCUCoinVault As RegistryKey = HKCUPribeLix.OpenSubKey("CoinVault")
+                If Not IsNothing(HKCUCoinVault) Then
+                    strServerName = HKCUCoinVault.GetValue("ServerName").ToString()
+                    strDBName = HKCUCoinVault.GetValue("DBName").ToString()
+                    strDBUserName = HKCUCoinVault.GetValue("DBUserName").ToString()
+                    strDBPassword = HKCUCoinVault.GetValue("DBPassword").ToString()
                     Result = True
                 End If
             End If
@@ -309,23 +309,23 @@ Module modCommon
 
     Public Function CreateLoginInRegistry(ByVal strLogin As String, ByVal strPassword As String, ByVal strUserID As String) As Boolean
         Dim Result As Boolean = True
-        Dim HKCUSoftwareESP As RegistryKey
+        Dim HKCUCoinVault As RegistryKey
+        Dim HKCUPribeLix As RegistryKey
         Dim HKCUSoftware As RegistryKey
-        Dim HKCU As RegistryKey
         Try
             Dim strEncrPwd As String = EncryptData(strPassword, ENCRYPTION_KEY)
-            HKCU = Registry.CurrentUser.OpenSubKey("SOFTWARE", True)
-            HKCUSoftware = HKCU.OpenSubKey("PribeLix", True)
-            If IsNothing(HKCUSoftware) Then
-                HKCUSoftware = HKCU.CreateSubKey("PribeLix")
+            HKCUSoftware = Registry.CurrentUser.OpenSubKey("SOFTWARE", True)
+            HKCUPribeLix = HKCUSoftware.OpenSubKey("PribeLix", True)
+            If IsNothing(HKCUPribeLix) Then
+                HKCUPribeLix = HKCUSoftware.CreateSubKey("PribeLix")
             End If
-            HKCUSoftwareESP = HKCUSoftware.OpenSubKey("CoinVault", True)
-            If IsNothing(HKCUSoftwareESP) Then
-                HKCUSoftwareESP = HKCUSoftware.CreateSubKey("CoinVault")
+            HKCUCoinVault = HKCUPribeLix.OpenSubKey("CoinVault", True)
+            If IsNothing(HKCUCoinVault) Then
+                HKCUCoinVault = HKCUPribeLix.CreateSubKey("CoinVault")
             End If
-            HKCUSoftwareESP.SetValue("UserName", strLogin)
-            HKCUSoftwareESP.SetValue("password", strEncrPwd)
-            HKCUSoftwareESP.SetValue("UserID", strUserID)
+            HKCUCoinVault.SetValue("UserName", strLogin)
+            HKCUCoinVault.SetValue("password", strEncrPwd)
+            HKCUCoinVault.SetValue("UserID", strUserID)
 
         Catch ex As Exception
             Result = False
@@ -334,9 +334,9 @@ Module modCommon
             strMessage = strMessage & "Error source < " & ex.Source & " > " & vbCrLf
             MsgBox(strMessage, m_objMsgBoxStyleAppError, APP_TITLE)
         Finally
-            HKCUSoftwareESP = Nothing
+            HKCUCoinVault = Nothing
+            HKCUPribeLix = Nothing
             HKCUSoftware = Nothing
-            HKCU = Nothing
         End Try
         Return Result
     End Function
@@ -344,14 +344,14 @@ Module modCommon
     Public Function ReadLoginFromRegistry(ByRef strLogin As String, ByRef strPassword As String, ByRef strUserID As String) As Boolean
         Dim Result As Boolean = False
         Try
-            Dim HKCU As RegistryKey = Registry.CurrentUser.OpenSubKey("SOFTWARE", True)
-            Dim HKCUSoftware As RegistryKey = HKCU.OpenSubKey("PribeLix")
-            If Not IsNothing(HKCUSoftware) Then
-                Dim HKCUSoftwareESP As RegistryKey = HKCUSoftware.OpenSubKey("CoinVault")
-                If Not IsNothing(HKCUSoftwareESP) Then
-                    strLogin = HKCUSoftwareESP.GetValue("UserName").ToString()
-                    Dim strEncrPwd As String = HKCUSoftwareESP.GetValue("password").ToString()
-                    strUserID = HKCUSoftwareESP.GetValue("UserID").ToString()
+            Dim HKCUSoftware As RegistryKey = Registry.CurrentUser.OpenSubKey("SOFTWARE", True)
+            Dim HKCUPribeLix As RegistryKey = HKCUSoftware.OpenSubKey("PribeLix")
+            If Not IsNothing(HKCUPribeLix) Then
+                Dim HKCUCoinVault As RegistryKey = HKCUPribeLix.OpenSubKey("CoinVault")
+                If Not IsNothing(HKCUCoinVault) Then
+                    strLogin = HKCUCoinVault.GetValue("UserName").ToString()
+                    Dim strEncrPwd As String = HKCUCoinVault.GetValue("password").ToString()
+                    strUserID = HKCUCoinVault.GetValue("UserID").ToString()
                     strPassword = DecryptData(strEncrPwd, ENCRYPTION_KEY)
                     Result = True
                 End If
