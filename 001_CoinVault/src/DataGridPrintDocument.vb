@@ -109,16 +109,8 @@ Public Class DataGridPrintDocument
         npp = npp + 1
 
         Dim MyTabStyle As DataGridTableStyle
-        Dim columnWidth As Single = 0
-        Dim lnCounter As Integer = 0
         Dim marginLeft As Single = ev.MarginBounds.Left
         Dim marginTop As Single = ev.MarginBounds.Top
-
-        ' calculate the number of rows per page to print 
-        Dim linesPerPage As Single = 0
-
-        ' Calculate the number of lines on a printed page 
-        linesPerPage = ev.MarginBounds.Height / (printFont.GetHeight(ev.Graphics))
 
         'find out if the gridtable style is defined:
         MyTabStyle = dataGridToPrint.TableStyles(objTable.TableName)

@@ -490,7 +490,6 @@ Public Class cCoin
         '---------------------------------------------------------------
         Dim bOk As Boolean = False
         Dim sqlText, sqlSort As String
-        Dim strOrderBy As String
         Dim dbAccess As cSQLAccess
         Dim strWhere As String = ""
 
@@ -573,8 +572,7 @@ Public Class cCoin
                 '-----------------------------------
                 sqlSort = "order by C.CoinYear, C.CoinMint, C.CoinOther"
 
-                strOrderBy = strOrderBy & sqlSort
-                sqlText = Replace(sqlText, ":4", strOrderBy)
+                sqlText = Replace(sqlText, ":4", sqlSort)
 
                 dbAccess = New cSQLAccess
                 If strTableName.Length = 0 Then
@@ -765,7 +763,6 @@ Public Class cCoin
         Dim dbAccess As cSQLAccess = Nothing
         Dim sqlWhere As String
         Dim strSearchFor As String
-        Dim sqlSort As String
         Dim sqlSortClause As String
 
         Try
@@ -817,13 +814,10 @@ Public Class cCoin
                     sqlWhere = " WHERE C.groupid = " & CStr(iGroupID) & " and C.AccountID = " & CStr(iAccountID) & sqlWhere
                     vSearchResultsOut = "Search for: " & strSearchFor
 
-                    sqlSort = ""
-
                     '-----------------------------------
                     '--- set up sort sequence
                     '-----------------------------------
                     sqlSortClause = "order by C.CoinYear, C.CoinMint, C.CoinOther"
-                    sqlSortClause = sqlSort & sqlSortClause
 
                     sqlText = (sqlText & sqlWhere) & sqlSortClause
                     dbAccess = New cSQLAccess

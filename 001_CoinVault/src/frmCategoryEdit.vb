@@ -91,8 +91,6 @@ Public Class frmCategoryEdit
 
         objCategory = Nothing
 
-        objCategory = Nothing
-
         ' submit is disabled by default
         butSubmit.Enabled = False
 
