@@ -402,7 +402,7 @@ Public Class cLookup
     End Function
 
     ''' <summary>
-    ''' Inserts when iFormAction is dataInsert and otherwise updates the row with LookupID
+    ''' Inserts when iFormAction is FormAction.Add and otherwise updates the row with LookupID
     ''' iLookupID.
     ''' </summary>
     Public Function LookupUpdate(ByVal iFormAction As Integer, ByVal iGroupID As Integer, _
@@ -609,7 +609,7 @@ Public Class cLookup
 
 #End Region
 
-#Region "Private Method's"
+#Region "Private Methods"
 
     Private Function ValidateLookupData(ByVal iOp As Integer, ByRef objDict As Object, ByRef errorList As ArrayList) As Object
         Dim blnOK As Object = True

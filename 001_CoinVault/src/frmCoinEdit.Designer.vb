@@ -1,5 +1,5 @@
 Partial Class frmCoinEdit
-	Inherits CoinVault.cBaseForm
+	Inherits CoinVault.cBaseform
 
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
         If disposing Then

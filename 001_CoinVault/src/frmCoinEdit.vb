@@ -1,5 +1,5 @@
 Public Class frmCoinEdit
-    Inherits CoinVault.cBaseForm
+    Inherits CoinVault.cBaseform
 
 #Region " Windows Form Designer generated code "
 
@@ -58,7 +58,7 @@ Public Class frmCoinEdit
     ''' </summary>
     Friend arrAttachments(2) As cAttachments
 
-#Region "Properites"
+#Region "Properties"
     Public Property FormMode() As Integer
         Get
             Return m_iFormAction
