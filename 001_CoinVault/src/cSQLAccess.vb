@@ -152,14 +152,14 @@ Public Class cSQLAccess
         objDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
         RunSql = True
     End Function
-    Function RunSql1(ByVal strQuery As String, ByVal strTableName As String, ByRef objDT As DataTable) As Boolean
+    Function RunSqlIntoTable(ByVal strQuery As String, ByVal strTableName As String, ByRef objDT As DataTable) As Boolean
         Dim cmd As SqlCommand
         Dim sqlConn As SqlConnection
         Dim da As SqlDataAdapter
         Dim ds As DataSet
         Dim strConnectionString As String
 
-        RunSql1 = False
+        RunSqlIntoTable = False
 
 
         strConnectionString = m_strConnectionString
@@ -176,7 +176,7 @@ Public Class cSQLAccess
         da.Fill(ds)
         sqlConn.Close()
         objDT = ds.Tables(strTableName)
-        RunSql1 = True
+        RunSqlIntoTable = True
     End Function
     Function RunSql(ByVal strQuery As String, ByVal strTableName As String, ByRef objDT As DataTable) As Boolean
         Dim cmd As SqlCommand

@@ -197,7 +197,7 @@ Public Class cUtils
         Return bReturn
     End Function
 
-    Function RequestMoneyAsNumber1(ByVal strValue As Object, ByRef strOut As Object, ByVal strNoData As Object, ByVal strMin As Object, ByVal strMax As Object, ByVal bOptional As Object, Optional ByRef iErrCode As Integer = 0) As Boolean
+    Function RequestMoneyAsCents(ByVal strValue As Object, ByRef strOut As Object, ByVal strNoData As Object, ByVal strMin As Object, ByVal strMax As Object, ByVal bOptional As Object, Optional ByRef iErrCode As Integer = 0) As Boolean
 
         Dim bReturn As Boolean = False
         Dim bGoOn As Boolean

@@ -143,9 +143,9 @@ Public Class CoinTests
         ' Amounts counted in cents: one decimal digit is padded, and empty is no amount.
         Dim vOut As Object = Nothing
         Dim iErrCode As Integer
-        Assert.True(New cUtils().RequestMoneyAsNumber1("12.5", vOut, "", 1, 7, False, iErrCode))
+        Assert.True(New cUtils().RequestMoneyAsCents("12.5", vOut, "", 1, 7, False, iErrCode))
         Assert.Equal("1250", vOut)
-        Assert.False(New cUtils().RequestMoneyAsNumber1("", vOut, "none", 1, 7, False, iErrCode))
+        Assert.False(New cUtils().RequestMoneyAsCents("", vOut, "none", 1, 7, False, iErrCode))
         Assert.Equal({"none", "3"}, {CStr(vOut), CStr(iErrCode)})
     End Sub
 
